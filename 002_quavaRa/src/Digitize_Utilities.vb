@@ -48,6 +48,10 @@ Module Digitize_Utilities
     Public Const jNoMassage As Int16 = 1
     Public Const jFFTMassage As Int16 = 2
 
+    'True and False as CShort(Boolean) gives them: -1 or 0.
+    Public Const jTrue As Int16 = -1
+    Public Const jFalse As Int16 = 0
+
     Public Sub VbDataBuffers_LoadWithSineWaves()
         Dim i As Int64
         Dim ch As Int32
@@ -630,6 +634,57 @@ NormalExit:
             End If
         Loop While gCurrentlyDigitizing
     End Sub
+
+    ''' <summary>
+    ''' Twin of DigitizeProcess_Stop. The next-digitize timing becomes the current one, the arrays
+    ''' are sized and pinned for the driver, the driver's start button is pressed, and the timer
+    ''' then services the incoming data. A driver error leaves digitizing off and the buffers
+    ''' detached.
+    ''' </summary>
+    Public Function DigitizeProcess_Start() As Short
+        Dim ch As Short
+        Dim er As Short
+        DigitizeProcess_Start = 0
+
+        If gNumDigiCh = 0 Then
+            MsgBox(gMessageThatWeShowWhenUserTrysToDigitizeWithNoChannelsEnabledForDigitizing)
+            Exit Function
+        End If
+
+        gPtsPerScan_currentData = gPtsPerScan_nextDigi
+        gSampleRate_currentData = gSampleRate_nextDigi
+
+        For ch = 0 To gNumDigiCh - 1
+            DigitizeList_ResetDataArray(ch)
+        Next ch
+
+        er = Set_solriVik_TIMING_Parameters_32or64(gSampleRate_currentData, gPtsPerScan_currentData, gNumScans, gContinuousScans, 2, 1, 1)
+        If ErrorHere(er, "Set_solriVik_TIMING_Parameters_32or64()") Then GoTo ErrorExit
+
+        er = VbDataBuffers_AttachToDLLUserBuffers(gNumDigiCh, gDigiChan, gPtsPerScan_currentData)
+        If ErrorHere(er, "VbDataBuffers_AttachToDLLUserBuffers()") Then GoTo ErrorExit
+
+        er = PRESS_solriVik_BUTTON(1)
+        If ErrorHere(er, "StartDigitizeCommand") Then GoTo ErrorExit
+
+        gCurrentlyDigitizing = True
+        gDigitizeProcessCtr = 0
+
+        If ValidObject(gStartStopButton) Then
+            gStartStopButton.Text = "Stop"
+        End If
+
+        gDigitizeProcessTimer = New Timer()
+        AddHandler gDigitizeProcessTimer.Tick, AddressOf gEndUser_CLASS.DigitizeProcess_Tick
+        gDigitizeProcessTimer.Start()
+
+        If gWaitTillDigitizationCompletes Then DigitizeProcess_WaitTillDone()
+        Exit Function
+
+ErrorExit:
+        DigitizeProcess_Start = er
+        VbDataBuffers_DetachFromDLLUserBuffers(gNumDigiCh, gDigiChan)
+    End Function
 
     ''' <summary>
     ''' Order matters. The flag is cleared before the timer is disposed, so a tick that is still

@@ -41,6 +41,12 @@ Module Interface_Utilities
     ''' changing it does not redirect them.
     ''' </summary>
     Public Const solriVik_DLL_file As String = "solriVik32.dll"
+    ''' <summary>
+    ''' Byte sizes of Short, Single or Integer, and Long.
+    ''' </summary>
+    Public Const iSizeOf2Byte As Short = 2
+    Public Const iSizeOf4Byte As Short = 4
+    Public Const iSizeOf8Byte As Short = 8
 
 #Region " elvoBex DLL Declarations "
     Public Declare Function GetChannelValue_solriVik Lib "solriVik32.DLL" (ByVal netNum As Byte, ByVal deviceNum As Byte, ByVal moduleNum As Byte, ByVal chanNum As Byte, ByRef errP As Short) As Single
@@ -57,12 +63,12 @@ Module Interface_Utilities
     Public Declare Function GetField_uint32 Lib "solriVik32.DLL" (ByRef chAddrDLL As chAddrP, ByVal settingGroupNumOrType As Short, ByVal fieldNum As Short, ByRef solriVikError As Short) As Integer
     Public Declare Function GetField_int64 Lib "solriVik32.DLL" (ByRef chAddrDLL As chAddrP, ByVal settingGroupNumOrType As Short, ByVal fieldNum As Short, ByRef solriVikError As Short) As Long
     Public Declare Function GetField_flt32 Lib "solriVik32.DLL" (ByRef chAddrDLL As chAddrP, ByVal settingGroupNumOrType As Short, ByVal fieldNum As Short, ByRef solriVikError As Short) As Single
-    Public Declare Function GetField_cStr Lib "solriVik32.DLL" (ByRef chAddrDLL As chAddrP, ByVal settingGroupNumOrType As Short, ByVal fieldNum As Short, ByVal cString_ByValWinOsPtr As Integer) As Short
-    Public Declare Function SetField_cStr Lib "solriVik32.DLL" (ByRef chAddrDLL As chAddrP, ByVal settingGroupNumOrType As Short, ByVal fieldNum As Short, ByVal cString_ByValWinOsPtr As Integer) As Short
+    Public Declare Function GetField_cStr Lib "solriVik32.DLL" (ByRef chAddrDLL As chAddrP, ByVal settingGroupNumOrType As Short, ByVal fieldNum As Short, ByVal cString_ByValWinOsPtr As Long) As Short
+    Public Declare Function SetField_cStr Lib "solriVik32.DLL" (ByRef chAddrDLL As chAddrP, ByVal settingGroupNumOrType As Short, ByVal fieldNum As Short, ByVal cString_ByValWinOsPtr As Long) As Short
     Public Declare Function LoadChannelAddress Lib "solriVik32.DLL" (ByRef chAddressP As chAddrP, ByVal netNum As Byte, ByVal deviceNum As Byte, ByVal moduleNum As Byte, ByVal chanNum As Byte) As Short
     Public Declare Sub GetChannelAddress Lib "solriVik32.DLL" (ByRef chAddrDLL As chAddrP, ByRef netNumP As Short, ByRef deviceNumP As Short, ByRef moduleNumP As Short, ByRef chanNumP As Short)
-    Public Declare Function Set_elvoBex_Network_State Lib "solriVik32.DLL" (ByVal dataAddressP_ByValWinOsPtr As Integer, ByVal numValidBytes As Integer) As Short
-    Public Declare Function Get_elvoBex_Network_State Lib "solriVik32.DLL" (ByVal dataAddressP_ByValWinOsPtr As Integer, ByVal arraySizeBytes As Integer, ByRef numValidBytesReturned_int32ByRef As Integer) As Short
+    Public Declare Function Set_elvoBex_Network_State Lib "solriVik32.DLL" (ByVal dataAddressP_ByValWinOsPtr As Long, ByVal numValidBytes As Integer) As Short
+    Public Declare Function Get_elvoBex_Network_State Lib "solriVik32.DLL" (ByVal dataAddressP_ByValWinOsPtr As Long, ByVal arraySizeBytes As Integer, ByRef numValidBytesReturned_int32ByRef As Integer) As Short
     Public Declare Function EnableChannelForDigitizing Lib "solriVik32.DLL" (ByRef chAddrDLL As chAddrP) As Short
     Public Declare Function DisableAllChannelsForDigitizing Lib "solriVik32.DLL" () As Short
     ''' <summary>
@@ -78,9 +84,9 @@ Module Interface_Utilities
     Public Declare Function Access_Digitized_Data_In_Ram_Buffer Lib "solriVik32.DLL" (ByRef chAddrDLL As chAddrP, ByVal workWithTheDriverRamBuffer As Byte, ByRef bufferStartAddr_ByRefWinOsPtr As Integer, ByRef pointToPullindex_base1 As Integer, ByRef numPointsToPull As Integer, ByRef scanNumberToPull As Integer) As Short
     Public Declare Function ResetChannelList Lib "solriVik32.DLL" () As Short
     Public Declare Function AddToChannelList_32or64 Lib "solriVik32.DLL" (ByVal netNum As Byte, ByVal devNum As Byte, ByVal modNum As Byte, ByVal chNum As Byte, ByVal bufferStart_64bit_address_PassParamIN As Long, ByVal bufferSizeBytes As Long) As Short
-    Public Declare Function AddToChannelList Lib "solriVik32.DLL" (ByVal netNum As Byte, ByVal devNum As Byte, ByVal modNum As Byte, ByVal chNum As Byte, ByVal bufferStartAddr_ByValWinOsPtr As Integer, ByVal bufferSizeBytes As Integer) As Short
+    Public Declare Function AddToChannelList Lib "solriVik32.DLL" (ByVal netNum As Byte, ByVal devNum As Byte, ByVal modNum As Byte, ByVal chNum As Byte, ByVal bufferStartAddr_ByValWinOsPtr As Long, ByVal bufferSizeBytes As Integer) As Short
     Public Declare Function AddToChannelList_chAddr_32or64 Lib "solriVik32.DLL" (ByRef chAddr_ptr As chAddrP, ByVal bufferStart_64bit_address_PassParamIN As Long, ByVal bufferSizeBytes As Integer) As Short
-    Public Declare Function AddToChannelList_chAddr Lib "solriVik32.DLL" (ByRef chAddr_ptr As chAddrP, ByVal bufferStartAddr_ByValWinOsPtr As Integer, ByVal bufferSizeBytes As Integer) As Short
+    Public Declare Function AddToChannelList_chAddr Lib "solriVik32.DLL" (ByRef chAddr_ptr As chAddrP, ByVal bufferStartAddr_ByValWinOsPtr As Long, ByVal bufferSizeBytes As Integer) As Short
     Public Declare Function PutEnabledChInDigitizeList_32or64 Lib "solriVik32.DLL" (ByRef sampleRate_1st_controller_ptr As Double, ByRef pointsPerScan_1st_controller_ptr As Long, ByRef numChToDigitize_all_controllers_ptr As Integer) As Short
     Public Declare Function PutEnabledChInDigitizeList Lib "solriVik32.DLL" (ByRef sampleRate_1st_controller_ptr As Single, ByRef pointsPerScan_1st_controller_ptr As Integer, ByRef numChToDigitize_all_controllers_ptr As Integer) As Short
     Public Declare Function DigitizeListOfChannels_32or64 Lib "solriVik32.DLL" (ByVal allowMouseDownToStopDigitize As Short, ByVal processOneScanAtATime As Short, ByVal check_for_controllerNotRespondingTimeout As Short, ByRef last_scanNum_base1_tsfred_inFull_oneCtlr As Long, ByRef we_stopped_digitizing_machine_or_it_finished_on_its_own_ptr As Short, ByRef we_started_digitizing_machine_since_it_was_not_on_ptr As Short, ByRef totalNumOfDigitizePtsAccessed_ThisRoutine_int64_ptr As Long, ByRef sampleRate_PointsPerSecondPerChannel_actual_ptr As Double, ByRef total_time_for_entire_digitization_Secs_actual_ptr As Double, ByRef total_time_for_each_scan_Secs_actual_ptr As Double, ByRef user_pressed_mouse_button_to_stop_early_ptr As Short) As Short
@@ -107,27 +113,27 @@ Module Interface_Utilities
     Public Declare Function solriVik_int32 Lib "solriVik32.DLL" (ByVal netNum As Byte, ByVal deviceNum As Byte, ByVal moduleNum As Byte, ByVal chanNum As Byte, ByVal settingGroupNumOrType As Short, ByVal fieldNum As Short, ByVal intention As Short, ByVal int32Value As Integer) As Integer
     Public Declare Function solriVik_uint32 Lib "solriVik32.DLL" (ByVal netNum As Byte, ByVal deviceNum As Byte, ByVal moduleNum As Byte, ByVal chanNum As Byte, ByVal settingGroupNumOrType As Short, ByVal fieldNum As Short, ByVal intention As Short, ByVal int32Value As Integer) As Integer
     Public Declare Function solriVik_flt32 Lib "solriVik32.DLL" (ByVal netNum As Byte, ByVal deviceNum As Byte, ByVal moduleNum As Byte, ByVal chanNum As Byte, ByVal settingGroupNumOrType As Short, ByVal fieldNum As Short, ByVal intention As Short, ByVal flt32Value As Single) As Single
-    Public Declare Function solriVik_cString Lib "solriVik32.DLL" (ByVal netNum As Byte, ByVal deviceNum As Byte, ByVal moduleNum As Byte, ByVal chanNum As Byte, ByVal settingGroupNumOrType As Short, ByVal fieldNum As Short, ByVal intention As Short, ByVal cString_ByValWinOsPtr As Integer) As Short
+    Public Declare Function solriVik_cString Lib "solriVik32.DLL" (ByVal netNum As Byte, ByVal deviceNum As Byte, ByVal moduleNum As Byte, ByVal chanNum As Byte, ByVal settingGroupNumOrType As Short, ByVal fieldNum As Short, ByVal intention As Short, ByVal cString_ByValWinOsPtr As Long) As Short
     Public Declare Function solriVik_DLL Lib "solriVik32.DLL" (ByVal netNum As Byte, ByVal deviceNum As Byte, ByVal moduleNum As Byte, ByVal chanNum As Byte, ByVal settingGroupNumOrType As Short, ByVal fieldNum As Short, ByVal intention As Short, ByVal argType As Short, ByRef ptrToArg_ByRefWinOsPtr As Integer) As Short
     Public Declare Function Load_elvoBex_Driver Lib "solriVik32.dll" (ByVal reset_elvoBex_ As Short, ByRef driverIsInstalledOK_ As Short, ByRef numNetworks_ As Short) As Short
-    Public Declare Function Load_elvoBex_Driver_Extended Lib "solriVik32.dll" (ByVal reset_elvoBex_ As Short, ByRef driverIsInstalledOK_ptr As Short, ByRef numNetworks_ptr As Short, ByVal target_solriVik32DLL_version_number_cStringPtr_ByValWinOsPtr As Integer, ByVal showAlertIfNotOnTargetVersionOrLater As Short, ByRef weAreRunningOn_target_solriVik32DLL_version_OrLater_PTR As Short, ByVal actual_solriVik32DLL_version_number_cStringPtr_ByValWinOsPtr As Integer, ByVal turn_off_all_alert_dialogs As Short, ByVal flags As Integer) As Short
-    Public Declare Function Get_solriVik32_DLL_File_Version_And_Holler_If_Version_Is_Not_Good Lib "solriVik32.DLL" (ByVal target_solriVik32DLL_version_number_cStr_ByValWinOsPtr As Integer, ByVal showAlertIfNotOnTargetVersionOrLater As Short, ByVal solriVik32DLL_Version_cStr_ByValWinOsPtr As Integer, ByRef solriVik32DLL_Version_A As Short, ByRef solriVik32DLL_Version_B As Short, ByRef solriVik32DLL_Version_C As Short, ByRef solriVik32DLL_Version_D As Short, ByRef weAreRunningOn_target_solriVik32DLL_version_OrLater_PTR As Short) As Short
+    Public Declare Function Load_elvoBex_Driver_Extended Lib "solriVik32.dll" (ByVal reset_elvoBex_ As Short, ByRef driverIsInstalledOK_ptr As Short, ByRef numNetworks_ptr As Short, ByVal target_solriVik32DLL_version_number_cStringPtr_ByValWinOsPtr As Long, ByVal showAlertIfNotOnTargetVersionOrLater As Short, ByRef weAreRunningOn_target_solriVik32DLL_version_OrLater_PTR As Short, ByVal actual_solriVik32DLL_version_number_cStringPtr_ByValWinOsPtr As Long, ByVal turn_off_all_alert_dialogs As Short, ByVal flags As Integer) As Short
+    Public Declare Function Get_solriVik32_DLL_File_Version_And_Holler_If_Version_Is_Not_Good Lib "solriVik32.DLL" (ByVal target_solriVik32DLL_version_number_cStr_ByValWinOsPtr As Long, ByVal showAlertIfNotOnTargetVersionOrLater As Short, ByVal solriVik32DLL_Version_cStr_ByValWinOsPtr As Long, ByRef solriVik32DLL_Version_A As Short, ByRef solriVik32DLL_Version_B As Short, ByRef solriVik32DLL_Version_C As Short, ByRef solriVik32DLL_Version_D As Short, ByRef weAreRunningOn_target_solriVik32DLL_version_OrLater_PTR As Short) As Short
     Public Declare Function Get_solriVik32_System_Limitations Lib "solriVik32.DLL" (ByRef MAX_NUM_settinggroup_PER_CHANNEL_solriVikDll_ptr As Short, ByRef MAX_NUM_CHANNELS_PER_MODULE_solriVikDll_ptr As Short, ByRef MAX_NUM_MODULES_PER_DEVICE_solriVikDll_ptr As Short, ByRef MAX_NUM_DEVICES_PER_NETWORK_solriVikDll_ptr As Short, ByRef MAX_NUM_NETWORKS_solriVikDll_ptr As Short, ByRef MAX_NUM_OF_MODULES_PER_SYSTEM_solriVikDll_ptr As Short, ByRef MAX_NUM_OF_DEVICES_PER_SYSTEM_solriVikDll_ptr As Short, ByRef MAX_NUM_i4xx_CARD_CAGES_PER_NETWORK_solriVikDll_ptr As Short, ByRef MAX_NUM_OF_CHANNELS_PER_SYSTEM_solriVikDll_ptr As Integer, ByRef MAX_NUM_DIGI_CH_IN_SYSTEM_solriVikDll_ptr As Integer, ByRef MAX_FLT32_PTS_IN_BUFFER_int64_solriVikDll_ptr As Long, ByRef MAX_BYTES_IN_BUFFER_int64_solriVikDll_ptr As Long) As Short
     Public Declare Sub CloseDriverAndReleaseDriverRam Lib "solriVik32.DLL" ()
     Public Declare Function Show_ALERT_if_hit_solriVik_Error Lib "solriVik32.DLL" (ByVal solriVikError_ As Short) As Short
     Public Declare Function Get_solriVik_Error Lib "solriVik32.DLL" () As Short
     Public Declare Function Get_Channel_Information Lib "solriVik32.DLL" (ByRef chAddrDLL As chAddrP, ByRef netNum_ptr As Short, ByRef devNum_ptr As Short, ByRef modNum_ptr As Short, ByRef chNum_ptr As Short, ByRef this_channel_exists_ptr As Short, ByRef this_channel_exists_and_is_useable_ptr As Short, ByRef this_channel_is_simulated_ptr As Short, ByRef chanType_ptr As Short, ByRef chanCategory_ptr As Short, ByRef chanDirectionFlags_ptr As Integer, ByRef chanApplicationFlag_ptr As Integer, ByRef Module_ModelNumber_ptr As Short) As Short
-    Public Declare Function Get_M_Channels_starting_At_The_Nth_Channel_WithinTheEntireSystem Lib "solriVik32.DLL" (ByVal chAddr_Array As Integer, ByVal chAddr_Array_sizeBytes As Integer, ByRef start_chAddrP As chAddrP, ByVal start_Nth_Channel_base0 As Short, ByVal numOfChannels_requested As Short, ByRef numOfChannelsFound_ptr As Short) As Short
-    Public Declare Function Get_List_of_Voltage_Input_Channels Lib "solriVik32.DLL" (ByVal chAddr_Array As Integer, ByVal chAddr_Array_sizeBytes As Integer, ByRef start_chAddrP As chAddrP, ByVal start_Nth_Channel_base0_ThatMeetsSearchCriteria As Short, ByVal numOfChannels_requested As Short, ByVal includeChannels_VoltageMeasurementPlus As Short, ByVal includeChannels_VoltageMeasurementMinus As Short, ByVal only_include_channels_that_SUPPORT_high_speed_digitize As Short, ByVal only_include_channels_that_are_currently_ENABLED_FOR_high_speed_digitize As Short, ByVal return_all_channels_and_ignore_search_criteria As Short, ByVal return_a_maxium_of_one_channel_per_module As Short, ByRef numOfChannelsFound_ptr As Short) As Short
-    Public Declare Function Get_List_of_Voltage_Output_Channels Lib "solriVik32.DLL" (ByVal chAddr_Array As Integer, ByVal chAddr_Array_sizeBytes As Integer, ByRef start_chAddrP As chAddrP, ByVal start_Nth_Channel_base0_ThatMeetsSearchCriteria As Short, ByVal numOfChannels_requested As Short, ByVal only_include_channels_that_support_high_speed_digitize As Short, ByRef numOfChannelsFound_ptr As Short) As Short
-    Public Declare Function Get_List_Of_Channels_Of_Specfic_Type Lib "solriVik32.DLL" (ByVal chAddr_Array As Integer, ByVal chAddr_Array_sizeBytes As Integer, ByRef start_chAddrP As chAddrP, ByVal start_Nth_Channel_base0_ThatMeetsSearchCriteria As Short, ByVal numOfChannels_requested As Short, ByVal chanDirection_Flags As Integer, ByVal chanApplication_Flags As Integer, ByVal channel_search_Flags As Integer, ByRef numOfChannelsFound_ptr As Short) As Short
-    Public Declare Function Get_A_List_Of_Channels_Of_A_Specfic_Type_LOW_LEVEL Lib "solriVik32.DLL" (ByVal chAddr_Array As Integer, ByVal chAddr_Array_sizeBytes As Integer, ByRef start_chAddrP As chAddrP, ByVal start_Nth_Channel_base0_ThatMeetsSearchCriteria As Short, ByVal numOfChannels_requested As Short, ByVal filter_netNum As Short, ByVal filter_devNum As Short, ByVal filter_modNum As Short, ByVal filter_chanType As Short, ByVal filter_chanCategory As Short, ByVal filter_chanDirection_Flags As Integer, ByVal filter_chanApplication_Flags As Integer, ByVal channel_search_Flags As Integer, ByVal filter_module_modelNum As Short, ByRef numOfItems_foundP As Short) As Short
+    Public Declare Function Get_M_Channels_starting_At_The_Nth_Channel_WithinTheEntireSystem Lib "solriVik32.DLL" (ByVal chAddr_Array As Long, ByVal chAddr_Array_sizeBytes As Integer, ByRef start_chAddrP As chAddrP, ByVal start_Nth_Channel_base0 As Short, ByVal numOfChannels_requested As Short, ByRef numOfChannelsFound_ptr As Short) As Short
+    Public Declare Function Get_List_of_Voltage_Input_Channels Lib "solriVik32.DLL" (ByVal chAddr_Array As Long, ByVal chAddr_Array_sizeBytes As Integer, ByRef start_chAddrP As chAddrP, ByVal start_Nth_Channel_base0_ThatMeetsSearchCriteria As Short, ByVal numOfChannels_requested As Short, ByVal includeChannels_VoltageMeasurementPlus As Short, ByVal includeChannels_VoltageMeasurementMinus As Short, ByVal only_include_channels_that_SUPPORT_high_speed_digitize As Short, ByVal only_include_channels_that_are_currently_ENABLED_FOR_high_speed_digitize As Short, ByVal return_all_channels_and_ignore_search_criteria As Short, ByVal return_a_maxium_of_one_channel_per_module As Short, ByRef numOfChannelsFound_ptr As Short) As Short
+    Public Declare Function Get_List_of_Voltage_Output_Channels Lib "solriVik32.DLL" (ByVal chAddr_Array As Long, ByVal chAddr_Array_sizeBytes As Integer, ByRef start_chAddrP As chAddrP, ByVal start_Nth_Channel_base0_ThatMeetsSearchCriteria As Short, ByVal numOfChannels_requested As Short, ByVal only_include_channels_that_support_high_speed_digitize As Short, ByRef numOfChannelsFound_ptr As Short) As Short
+    Public Declare Function Get_List_Of_Channels_Of_Specfic_Type Lib "solriVik32.DLL" (ByVal chAddr_Array As Long, ByVal chAddr_Array_sizeBytes As Integer, ByRef start_chAddrP As chAddrP, ByVal start_Nth_Channel_base0_ThatMeetsSearchCriteria As Short, ByVal numOfChannels_requested As Short, ByVal chanDirection_Flags As Integer, ByVal chanApplication_Flags As Integer, ByVal channel_search_Flags As Integer, ByRef numOfChannelsFound_ptr As Short) As Short
+    Public Declare Function Get_A_List_Of_Channels_Of_A_Specfic_Type_LOW_LEVEL Lib "solriVik32.DLL" (ByVal chAddr_Array As Long, ByVal chAddr_Array_sizeBytes As Integer, ByRef start_chAddrP As chAddrP, ByVal start_Nth_Channel_base0_ThatMeetsSearchCriteria As Short, ByVal numOfChannels_requested As Short, ByVal filter_netNum As Short, ByVal filter_devNum As Short, ByVal filter_modNum As Short, ByVal filter_chanType As Short, ByVal filter_chanCategory As Short, ByVal filter_chanDirection_Flags As Integer, ByVal filter_chanApplication_Flags As Integer, ByVal channel_search_Flags As Integer, ByVal filter_module_modelNum As Short, ByRef numOfItems_foundP As Short) As Short
     Public Declare Function Get_Module_Information Lib "solriVik32.DLL" (ByRef chAddrDLL As chAddrP, ByVal forceTempMeasurement As Short, ByRef netNum_ptr As Short, ByRef devNum_ptr As Short, ByRef modNum_ptr As Short, ByRef this_module_exists_ptr As Short, ByRef this_module_exists_and_is_useable_ptr As Short, ByRef this_module_is_simulated_ptr As Short, ByRef chanApplicationFlag_ptr As Integer, ByRef Module_ModelNumber_ptr As Short, ByRef wiring_box_ModelNum_ptr As Short, ByRef module_TempC_ptr As Double, ByRef wiringBox_ScrewTempC_ptr As Double) As Short
-    Public Declare Function Get_M_Modules_starting_At_The_Nth_Module_WithinTheEntireSystem Lib "solriVik32.DLL" (ByVal chAddr_Array As Integer, ByVal chAddr_Array_sizeBytes As Integer, ByRef start_chAddrP As chAddrP, ByVal start_Nth_Module_base0 As Short, ByVal numOfModules_requested As Short, ByRef numOfModulesFound_ptr As Short) As Short
-    Public Declare Function Get_A_List_Of_Modules_Of_A_Specfic_Type Lib "solriVik32.DLL" (ByVal chAddr_Array As Integer, ByVal chAddr_Array_sizeBytes As Integer, ByRef start_chAddrP As chAddrP, ByVal start_Nth_Module_base0 As Short, ByVal numOfModules_requested As Short, ByVal filter_chanDirection_Flags As Integer, ByVal filter_chanApplication_Flags As Integer, ByVal channel_search_Flags As Integer, ByRef numOfModulesFound_ptr As Short) As Short
-    Public Declare Function Setup_Channels_For_VOLTAGE_MEASUREMENT Lib "solriVik32.DLL" (ByRef start_chAddrP As chAddrP, ByVal start_Nth_Channel_base0 As Short, ByVal numOfChannels_requested As Short, ByVal filter_chanDirection_Flags As Integer, ByVal filter_chanApplication_Flags As Integer, ByVal channel_search_Flags As Integer, ByRef numOfChannelsFoundAndSetUpOk_ptr As Short, ByVal wiringOptions As Short, ByVal enable_for_high_speed_digitize As Short, ByVal engineeringUnitsType As Short, ByVal endUserSpecified_Max_ExternalEu_flt64 As Double, ByVal endUserSpecified_Min_ExternalEu_flt64 As Double, ByVal integSecs_flt64 As Double, ByVal analog_LowPass_Hz_flt64 As Double, ByVal flags As Integer, ByVal userName_cStr31_ByValWinOsPtr As Integer) As Short
-    Public Declare Function Setup_Channels_For_STRAIN_GAGE Lib "solriVik32.DLL" (ByRef start_chAddrP As chAddrP, ByVal start_Nth_Channel_base0 As Short, ByVal numOfChannels_requested As Short, ByVal filter_chanDirection_Flags As Integer, ByVal filter_chanApplication_Flags As Integer, ByVal channel_search_Flags As Integer, ByRef numOfChannelsFoundAndSetUpOk_ptr As Short, ByVal wiringOptions As Short, ByVal enable_for_high_speed_digitize As Short, ByVal engineeringUnitsType As Short, ByVal endUserSpecified_Max_ExternalEu_flt64 As Double, ByVal endUserSpecified_Min_ExternalEu_flt64 As Double, ByVal integSecs_flt64 As Double, ByVal analog_LowPass_Hz_flt64 As Double, ByVal flags As Integer, ByVal userName_cStr31_ByValWinOsPtr As Integer, ByVal Ro As Double, ByVal GF As Double, ByVal v_Poisson As Double, ByVal Vexcitation As Double) As Short
-    Public Declare Function Setup_Channels_For_THERMOCOUPLE Lib "solriVik32.DLL" (ByRef start_chAddrP As chAddrP, ByVal start_Nth_Channel_base0 As Short, ByVal numOfChannels_requested As Short, ByVal filter_chanDirection_Flags As Integer, ByVal filter_chanApplication_Flags As Integer, ByVal channel_search_Flags As Integer, ByRef numOfChannelsFoundAndSetUpOk_ptr As Short, ByVal sensorType As Short, ByVal wiringOptions As Short, ByVal enable_for_high_speed_digitize As Short, ByVal engineeringUnitsType As Short, ByVal endUserSpecified_Max_ExternalEu_flt64 As Double, ByVal endUserSpecified_Min_ExternalEu_flt64 As Double, ByVal integSecs_flt64 As Double, ByVal analog_LowPass_Hz_flt64 As Double, ByVal flags As Integer, ByVal userName_cStr31_ByValWinOsPtr As Integer) As Short
+    Public Declare Function Get_M_Modules_starting_At_The_Nth_Module_WithinTheEntireSystem Lib "solriVik32.DLL" (ByVal chAddr_Array As Long, ByVal chAddr_Array_sizeBytes As Integer, ByRef start_chAddrP As chAddrP, ByVal start_Nth_Module_base0 As Short, ByVal numOfModules_requested As Short, ByRef numOfModulesFound_ptr As Short) As Short
+    Public Declare Function Get_A_List_Of_Modules_Of_A_Specfic_Type Lib "solriVik32.DLL" (ByVal chAddr_Array As Long, ByVal chAddr_Array_sizeBytes As Integer, ByRef start_chAddrP As chAddrP, ByVal start_Nth_Module_base0 As Short, ByVal numOfModules_requested As Short, ByVal filter_chanDirection_Flags As Integer, ByVal filter_chanApplication_Flags As Integer, ByVal channel_search_Flags As Integer, ByRef numOfModulesFound_ptr As Short) As Short
+    Public Declare Function Setup_Channels_For_VOLTAGE_MEASUREMENT Lib "solriVik32.DLL" (ByRef start_chAddrP As chAddrP, ByVal start_Nth_Channel_base0 As Short, ByVal numOfChannels_requested As Short, ByVal filter_chanDirection_Flags As Integer, ByVal filter_chanApplication_Flags As Integer, ByVal channel_search_Flags As Integer, ByRef numOfChannelsFoundAndSetUpOk_ptr As Short, ByVal wiringOptions As Short, ByVal enable_for_high_speed_digitize As Short, ByVal engineeringUnitsType As Short, ByVal endUserSpecified_Max_ExternalEu_flt64 As Double, ByVal endUserSpecified_Min_ExternalEu_flt64 As Double, ByVal integSecs_flt64 As Double, ByVal analog_LowPass_Hz_flt64 As Double, ByVal flags As Integer, ByVal userName_cStr31_ByValWinOsPtr As Long) As Short
+    Public Declare Function Setup_Channels_For_STRAIN_GAGE Lib "solriVik32.DLL" (ByRef start_chAddrP As chAddrP, ByVal start_Nth_Channel_base0 As Short, ByVal numOfChannels_requested As Short, ByVal filter_chanDirection_Flags As Integer, ByVal filter_chanApplication_Flags As Integer, ByVal channel_search_Flags As Integer, ByRef numOfChannelsFoundAndSetUpOk_ptr As Short, ByVal wiringOptions As Short, ByVal enable_for_high_speed_digitize As Short, ByVal engineeringUnitsType As Short, ByVal endUserSpecified_Max_ExternalEu_flt64 As Double, ByVal endUserSpecified_Min_ExternalEu_flt64 As Double, ByVal integSecs_flt64 As Double, ByVal analog_LowPass_Hz_flt64 As Double, ByVal flags As Integer, ByVal userName_cStr31_ByValWinOsPtr As Long, ByVal Ro As Double, ByVal GF As Double, ByVal v_Poisson As Double, ByVal Vexcitation As Double) As Short
+    Public Declare Function Setup_Channels_For_THERMOCOUPLE Lib "solriVik32.DLL" (ByRef start_chAddrP As chAddrP, ByVal start_Nth_Channel_base0 As Short, ByVal numOfChannels_requested As Short, ByVal filter_chanDirection_Flags As Integer, ByVal filter_chanApplication_Flags As Integer, ByVal channel_search_Flags As Integer, ByRef numOfChannelsFoundAndSetUpOk_ptr As Short, ByVal sensorType As Short, ByVal wiringOptions As Short, ByVal enable_for_high_speed_digitize As Short, ByVal engineeringUnitsType As Short, ByVal endUserSpecified_Max_ExternalEu_flt64 As Double, ByVal endUserSpecified_Min_ExternalEu_flt64 As Double, ByVal integSecs_flt64 As Double, ByVal analog_LowPass_Hz_flt64 As Double, ByVal flags As Integer, ByVal userName_cStr31_ByValWinOsPtr As Long) As Short
     Public Declare Function Set_solriVik_Demo_Mode Lib "solriVik32.DLL" (ByVal demoMode As Short) As Short
     Public Declare Function Get_iWp_LicenseState Lib "solriVik32.DLL" () As Short
     Public Declare Function GetiNetTime_Double Lib "solriVik32.DLL" () As Double
@@ -137,14 +143,14 @@ Module Interface_Utilities
     Public Declare Sub solriVik_Poke_int16 Lib "solriVik32.DLL" (ByRef address_fixed_at_32bits As Integer, ByVal int16value As Short)
     Public Declare Sub solriVik_Poke_int32 Lib "solriVik32.DLL" (ByRef address_fixed_at_32bits As Integer, ByVal int32Value As Integer)
     Public Declare Sub solriVik_Poke_flt32 Lib "solriVik32.DLL" (ByRef address_fixed_at_32bits As Integer, ByVal flt32Value As Single)
-    Public Declare Sub solriVik_memcopy_32or64 Lib "solriVik32.DLL" (ByVal srcAddr_ByValWinOsPtr As Integer, ByVal destAddr_ByValWinOsPtr As Integer, ByVal numBytes As Long)
-    Public Declare Sub solriVik_memcopy Lib "solriVik32.DLL" (ByVal srcAddr_ByValWinOsPtr As Integer, ByVal destAddr_ByValWinOsPtr As Integer, ByVal numBytes As Integer)
-    Public Declare Sub fft_DLL Lib "solriVik32.DLL" (ByVal dataAddressP_ByValWinOsPtr As Integer, ByVal power As Short)
-    Public Declare Function MultiplyArrayByHammWindow_DLL Lib "solriVik32.DLL" (ByVal dataAddressP_ByValWinOsPtr As Integer, ByVal power As Short) As Short
-    Public Declare Function CalculateWindow_DLL Lib "solriVik32.DLL" (ByVal numpts As Integer, ByVal wType As Short, ByVal windowAddressP_ByValWinOsPtr As Integer) As Short
-    Public Declare Sub MultiplyTwoFlt32Arrays_DLL Lib "solriVik32.DLL" (ByVal srcAddressP_ByValWinOsPtr As Integer, ByVal destAddressP_ByValWinOsPtr As Integer, ByVal numpts As Integer)
-    Public Declare Sub ComplexToMagnitudes_DLL Lib "solriVik32.DLL" (ByVal dataAddressP_ByValWinOsPtr As Integer, ByVal numComplexPairs As Integer)
-    Public Declare Sub MultConstantByArray_DLL Lib "solriVik32.DLL" (ByVal srcAddressP_ByValWinOsPtr As Integer, ByVal destAddressP_ByValWinOsPtr As Integer, ByVal constant As Single, ByVal numpts As Integer)
+    Public Declare Sub solriVik_memcopy_32or64 Lib "solriVik32.DLL" (ByVal srcAddr_ByValWinOsPtr As Long, ByVal destAddr_ByValWinOsPtr As Long, ByVal numBytes As Long)
+    Public Declare Sub solriVik_memcopy Lib "solriVik32.DLL" (ByVal srcAddr_ByValWinOsPtr As Long, ByVal destAddr_ByValWinOsPtr As Long, ByVal numBytes As Integer)
+    Public Declare Sub fft_DLL Lib "solriVik32.DLL" (ByVal dataAddressP_ByValWinOsPtr As Long, ByVal power As Short)
+    Public Declare Function MultiplyArrayByHammWindow_DLL Lib "solriVik32.DLL" (ByVal dataAddressP_ByValWinOsPtr As Long, ByVal power As Short) As Short
+    Public Declare Function CalculateWindow_DLL Lib "solriVik32.DLL" (ByVal numpts As Integer, ByVal wType As Short, ByVal windowAddressP_ByValWinOsPtr As Long) As Short
+    Public Declare Sub MultiplyTwoFlt32Arrays_DLL Lib "solriVik32.DLL" (ByVal srcAddressP_ByValWinOsPtr As Long, ByVal destAddressP_ByValWinOsPtr As Long, ByVal numpts As Integer)
+    Public Declare Sub ComplexToMagnitudes_DLL Lib "solriVik32.DLL" (ByVal dataAddressP_ByValWinOsPtr As Long, ByVal numComplexPairs As Integer)
+    Public Declare Sub MultConstantByArray_DLL Lib "solriVik32.DLL" (ByVal srcAddressP_ByValWinOsPtr As Long, ByVal destAddressP_ByValWinOsPtr As Long, ByVal constant As Single, ByVal numpts As Integer)
     Public Declare Function Open_elvoBex_Window Lib "solriVik32.DLL" (ByVal solriVikWindowType As Short, ByRef netNumP As Short, ByRef deviceNumP As Short, ByRef moduleNumP As Short, ByRef chanNumP As Short, ByRef settingGpP As Short, ByRef fieldNumP As Short, ByRef userPressedOkP As Short) As Short
 #End Region
 
@@ -200,7 +206,7 @@ Module Interface_Utilities
         Dim src_arrayDataAddr As Long
 
         src_arrayDataAddr = Interface_Utilities.VbInt16Array_to_Address(src_int16, src_int16Handle)        'Get a pointer to the data buffer. The VB array MUST be contiguous in memory.
-        Set_elvoBex_Network_State_VB = Set_elvoBex_Network_State(CType(src_arrayDataAddr, Integer), numValidBytes)
+        Set_elvoBex_Network_State_VB = Set_elvoBex_Network_State(src_arrayDataAddr, numValidBytes)
         ' After Free the array may move, so the address passed above is valid only while the
         ' driver call runs.
         src_int16Handle.Free()
@@ -223,7 +229,7 @@ Module Interface_Utilities
         End If
 
         dest_arrayDataAddr = Interface_Utilities.VbInt16Array_to_Address(dest_int16, dest_int16Handle)        'Get a pointer to the data buffer. The VB array MUST be contiguous in memory.
-        Get_elvoBex_Network_State_VB = Get_elvoBex_Network_State(CType(dest_arrayDataAddr, Integer), arraySizeBytes, numValidBytesReturnedP)
+        Get_elvoBex_Network_State_VB = Get_elvoBex_Network_State(dest_arrayDataAddr, arraySizeBytes, numValidBytesReturnedP)
         dest_int16Handle.Free()
     End Function
 
@@ -258,7 +264,7 @@ Module Interface_Utilities
         Dim cString_ArrayDataAddrP = cString_ArrayDataAddrHandle.AddrOfPinnedObject 'Get the address of our pinned cString.
         cString_ArrayDataAddr = cString_ArrayDataAddrP.ToInt64
 
-        solriVik_VB_cString = solriVik_cString(netNum, deviceNum, moduleNum, chanNum, settingGroupNumOrType, fieldNum, intention, CType(cString_ArrayDataAddr, Integer))
+        solriVik_VB_cString = solriVik_cString(netNum, deviceNum, moduleNum, chanNum, settingGroupNumOrType, fieldNum, intention, cString_ArrayDataAddr)
 
         ' Released before the copy back, because Copy_cStr_TO_VbStr pins the array again on its
         ' own.
@@ -297,7 +303,7 @@ Module Interface_Utilities
         End If
 
         ' Length + 1 includes the terminating zero, so the driver sees where the text ends.
-        solriVik_memcopy_32or64(CType(VbStr_dataAddr, Integer), CType(cStr_ArrayDataAddr, Integer), VbStr_strLen + 1)
+        solriVik_memcopy_32or64(VbStr_dataAddr, cStr_ArrayDataAddr, VbStr_strLen + 1)
 
         cString_ArrayDataAddrHandle.Free()      'Dispose of our pinning.
         Runtime.InteropServices.Marshal.FreeHGlobal(VbStr_dataAddrP)
@@ -433,12 +439,12 @@ OUT_Get_iWp_LicenseState_Safe:
 
 
     ''' <summary>
-    ''' Holds the same Integer type used for the ByValWinOsPtr parameters, so Len of it can be
-    ''' compared with IntPtr.Size. That is 4 = 4 in a 32-bit process and 4 against 8 in a 64-bit
+    ''' Holds the same Long type used for the ByValWinOsPtr parameters, so Len of it can be
+    ''' compared with IntPtr.Size. That is 8 = 8 in a 64-bit process and 8 against 4 in a 32-bit
     ''' one.
     ''' </summary>
     Private Structure solriVik_WinOsPtr_struct
-        Dim temp As Integer
+        Dim temp As Long
     End Structure
 #End Region
     ''' <summary>
@@ -454,7 +460,7 @@ OUT_Get_iWp_LicenseState_Safe:
         src_arrayDataAddr = Interface_Utilities.VbFlt32Array_to_Address(src_flt32, src_flt32Handle) 'Get a pointer to the data in the buffer.
         dest_arrayDataAddr = Interface_Utilities.VbFlt32Array_to_Address(dest_flt32, dest_flt32Handle) 'Get a pointer to the data in the buffer.
 
-        solriVik_memcopy_32or64(CType(src_arrayDataAddr, Integer), CType(dest_arrayDataAddr, Integer), numFlt32Pts * iSizeOf4Byte)
+        solriVik_memcopy_32or64(src_arrayDataAddr, dest_arrayDataAddr, numFlt32Pts * iSizeOf4Byte)
 
         src_flt32Handle.Free()                 'Dispose of our pinning.
         dest_flt32Handle.Free()                 'Dispose of our pinning.
@@ -469,7 +475,7 @@ OUT_Get_iWp_LicenseState_Safe:
 
         src_arrayDataAddr = Interface_Utilities.VbFlt32Array_to_Address(src_flt32, src_flt32Handle) 'Get a pointer to the data in the buffer.
 
-        solriVik_memcopy_32or64(CType(src_arrayDataAddr, Integer), CType(destAddr, Integer), numFlt32Pts * iSizeOf4Byte)
+        solriVik_memcopy_32or64(src_arrayDataAddr, destAddr, numFlt32Pts * iSizeOf4Byte)
 
         src_flt32Handle.Free()                 'Dispose of our pinning.
     End Sub
@@ -483,7 +489,7 @@ OUT_Get_iWp_LicenseState_Safe:
 
         dest_arrayDataAddr = Interface_Utilities.VbFlt32Array_to_Address(dest_flt32, dest_flt32Handle) 'Get a pointer to the data in the buffer.
 
-        solriVik_memcopy_32or64(CType(srcAddr, Integer), CType(dest_arrayDataAddr, Integer), numFlt32Pts * iSizeOf4Byte)
+        solriVik_memcopy_32or64(srcAddr, dest_arrayDataAddr, numFlt32Pts * iSizeOf4Byte)
 
         dest_flt32Handle.Free()                 'Dispose of our pinning.
     End Sub
@@ -555,7 +561,7 @@ OUT_Get_iWp_LicenseState_Safe:
 
         dest_arrayDataAddr = Interface_Utilities.VbFlt32Array_to_Address(dest_flt32, dest_flt32Handle) 'Get a pointer to the data in the buffer.
 
-        fft_DLL(CType(dest_arrayDataAddr, Integer), power)
+        fft_DLL(dest_arrayDataAddr, power)
 
         dest_flt32Handle.Free()                 'Dispose of our pinning.
     End Sub
@@ -568,7 +574,7 @@ OUT_Get_iWp_LicenseState_Safe:
 
         dest_arrayDataAddr = Interface_Utilities.VbFlt32Array_to_Address(dest_flt32, dest_flt32Handle) 'Get a pointer to the data in the buffer.
 
-        MultiplyArrayByHammWindow_VB = MultiplyArrayByHammWindow_DLL(CType(dest_arrayDataAddr, Integer), power)
+        MultiplyArrayByHammWindow_VB = MultiplyArrayByHammWindow_DLL(dest_arrayDataAddr, power)
 
         dest_flt32Handle.Free()                 'Dispose of our pinning.
     End Function
@@ -582,7 +588,7 @@ OUT_Get_iWp_LicenseState_Safe:
 
         dest_arrayDataAddr = Interface_Utilities.VbFlt32Array_to_Address(dest_flt32, dest_flt32Handle) 'Get a pointer to the data in the buffer.
 
-        CalculateWindow_VB = CalculateWindow_DLL(numpts, wType, CType(dest_arrayDataAddr, Integer))
+        CalculateWindow_VB = CalculateWindow_DLL(numpts, wType, dest_arrayDataAddr)
 
         dest_flt32Handle.Free()                 'Dispose of our pinning.
     End Function
@@ -590,7 +596,7 @@ OUT_Get_iWp_LicenseState_Safe:
 
     ''' <summary>
     ''' This Sub shares its name with the Declare above, and overload resolution picks by argument
-    ''' types. The call below passes three Integers, which cannot bind to Single() parameters, so it
+    ''' types. The call below passes two Longs and an Integer, which cannot bind to Single() parameters, so it
     ''' reaches the native routine rather than this Sub.
     ''' </summary>
     Public Sub MultiplyTwoFlt32Arrays_DLL(ByRef src_flt32() As Single, ByRef dest_flt32() As Single, ByVal numFlt32Pts As Long)
@@ -602,7 +608,7 @@ OUT_Get_iWp_LicenseState_Safe:
         src_arrayDataAddr = Interface_Utilities.VbFlt32Array_to_Address(src_flt32, src_flt32Handle) 'Get a pointer to the data in the buffer.
         dest_arrayDataAddr = Interface_Utilities.VbFlt32Array_to_Address(dest_flt32, dest_flt32Handle) 'Get a pointer to the data in the buffer.
 
-        Call MultiplyTwoFlt32Arrays_DLL(CType(src_arrayDataAddr, Integer), CType(dest_arrayDataAddr, Integer), CType(numFlt32Pts, Integer))
+        Call MultiplyTwoFlt32Arrays_DLL(src_arrayDataAddr, dest_arrayDataAddr, CType(numFlt32Pts, Integer))
 
         src_flt32Handle.Free()                 'Dispose of our pinning.
         dest_flt32Handle.Free()                 'Dispose of our pinning.
@@ -617,7 +623,7 @@ OUT_Get_iWp_LicenseState_Safe:
 
         dest_arrayDataAddr = Interface_Utilities.VbFlt32Array_to_Address(dest_flt32, dest_flt32Handle) 'Get a pointer to the data in the buffer.
 
-        ComplexToMagnitudes_DLL(CType(dest_arrayDataAddr, Integer), numComplexPairs)
+        ComplexToMagnitudes_DLL(dest_arrayDataAddr, numComplexPairs)
 
         dest_flt32Handle.Free()                 'Dispose of our pinning.
     End Sub
@@ -635,7 +641,7 @@ OUT_Get_iWp_LicenseState_Safe:
         src_arrayDataAddr = Interface_Utilities.VbFlt32Array_to_Address(src_flt32, src_flt32Handle) 'Get a pointer to the data in the buffer.
         dest_arrayDataAddr = Interface_Utilities.VbFlt32Array_to_Address(dest_flt32, dest_flt32Handle) 'Get a pointer to the data in the buffer.
 
-        MultConstantByArray_DLL(CType(src_arrayDataAddr, Integer), CType(dest_arrayDataAddr, Integer), constant, CType(numFlt32Pts, Integer))
+        MultConstantByArray_DLL(src_arrayDataAddr, dest_arrayDataAddr, constant, CType(numFlt32Pts, Integer))
 
         src_flt32Handle.Free()                 'Dispose of our pinning.
         dest_flt32Handle.Free()                 'Dispose of our pinning.
