@@ -12,7 +12,6 @@ Friend Module ProgramUnderTest
     Private ReadOnly messageBoxType As Type = GetType(MessageBox).GetNestedType("MessageBoxForm", BindingFlags.NonPublic)
     Private ReadOnly messageTextField As FieldInfo = messageBoxType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
     Private theWindow As EndUser_Window
-    Private ReadOnly seenDialogs As New HashSet(Of Form)
     Friend StartupMessages As New List(Of String)
 
     Friend Function Window() As EndUser_Window
@@ -48,16 +47,22 @@ Friend Module ProgramUnderTest
 
     Private Sub Poll(ByVal messages As List(Of String), ByVal onDialog As Action(Of Form), ByVal finished As Func(Of Boolean), ByVal seconds As Integer)
         Dim deadline As Date = Now.AddSeconds(seconds)
+        Dim seenDialogs As New HashSet(Of Form)
         Do
             Thread.Sleep(50)
-            Dim scan As IAsyncResult = theWindow.BeginInvoke(Sub() CloseMessageBoxes(messages, onDialog))
+            Dim scan As IAsyncResult = theWindow.BeginInvoke(Sub() CloseMessageBoxes(messages, onDialog, seenDialogs))
             scan.AsyncWaitHandle.WaitOne(2000)
-            If scan.IsCompleted AndAlso CBool(theWindow.Invoke(finished)) Then Exit Do
+            If scan.IsCompleted AndAlso CBool(theWindow.Invoke(Function() finished() AndAlso Not MessageBoxIsOpen())) Then Exit Do
             Assert.True(Now < deadline, "the program did not finish in " & seconds & " s; messages: " & String.Join(" | ", messages))
         Loop
     End Sub
 
-    Private Sub CloseMessageBoxes(ByVal messages As List(Of String), ByVal onDialog As Action(Of Form))
+    ''' <summary>A message box about to show counts too: the program is not done until it is closed.</summary>
+    Private Function MessageBoxIsOpen() As Boolean
+        Return Application.OpenForms.Cast(Of Form)().Any(Function(f) messageBoxType.IsInstanceOfType(f))
+    End Function
+
+    Private Sub CloseMessageBoxes(ByVal messages As List(Of String), ByVal onDialog As Action(Of Form), ByVal seenDialogs As HashSet(Of Form))
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
             If f Is theWindow OrElse Not f.Visible Then Continue For
             If messageBoxType.IsInstanceOfType(f) Then
