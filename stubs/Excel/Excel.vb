@@ -94,12 +94,11 @@ Namespace Microsoft.Office.Interop.Excel
     Public Class Pane
         ' Rows a pane shows: the stand-in has no screen, so this is a fixed window height.
         Private Const RowsShown As Integer = 40
-        Private ReadOnly visibleSheet As New Worksheet()
         Public Property ScrollRow As Integer = 1
 
         Public ReadOnly Property VisibleRange As Range
             Get
-                Return New Range(visibleSheet, ScrollRow, 1, ScrollRow + RowsShown - 1, 1)
+                Return New Range(Nothing, ScrollRow, 1, ScrollRow + RowsShown - 1, 1)
             End Get
         End Property
     End Class

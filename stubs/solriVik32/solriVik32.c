@@ -397,10 +397,8 @@ int16_t Service_All_solriVik_Digitize_Buffers_32or64(uint8_t net, int16_t *nextA
     pointsArrived = (int64_t)(secondsSince(&startTime) * getDouble(TIMING_NET, FLD_SAMPLE_RATE));
     if (!continuous && pointsArrived > total) pointsArrived = total;
 
-    for (int c = 1; c <= NUM_DEMO_CHANNELS; c++) {
-        if (!channelIsDigitized(c)) continue;
-        if (!first) first = c;
-    }
+    for (int c = NUM_DEMO_CHANNELS; c >= 1; c--)
+        if (channelIsDigitized(c)) first = c;
     if (first) {
         int64_t start, end;
         nextSegment(first, pts, &start, &end);
