@@ -38,8 +38,7 @@ Public Class FftTests
 
     <Fact>
     Public Sub AScanOfAChannelLoadedWithFftMassageEndsAsItsSpectrum()
-        Dim folder As String = FreshFolder()
-        Environment.SetEnvironmentVariable("SOLRIVIK_DIRECTORY", folder)
+        Dim folder As String = DriverDirectory()
         SetTiming(16, 16)
         ChooseChannels("1")
         Dim w As EndUser_Window = Window()

@@ -106,6 +106,13 @@ Friend Module ProgramUnderTest
         Return folder
     End Function
 
+    ''' <summary>A fresh folder that is also the driver's directory, where Save and Load keep Internal.iNt.</summary>
+    Friend Function DriverDirectory() As String
+        Dim folder As String = FreshFolder()
+        Environment.SetEnvironmentVariable("SOLRIVIK_DIRECTORY", folder)
+        Return folder
+    End Function
+
     ''' <summary>The one workbook written in folder, as rows of cells.</summary>
     Friend Function Workbook(ByVal folder As String) As String()()
         Dim books As String() = Directory.GetFiles(folder, "Book*.csv")

@@ -1,11 +1,4 @@
 Public Class SaveLoadTests
-    ''' <summary>The driver's directory, where Save and Load keep Internal.iNt.</summary>
-    Private Shared Function DriverDirectory() As String
-        Dim folder As String = FreshFolder()
-        Environment.SetEnvironmentVariable("SOLRIVIK_DIRECTORY", folder)
-        Return folder
-    End Function
-
     <Fact>
     Public Sub LoadBringsBackTheTimingAndChannelsThatSaveWrote()
         Dim folder As String = DriverDirectory()
