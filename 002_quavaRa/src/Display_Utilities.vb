@@ -529,7 +529,6 @@ Module Display_Utilities
 
             If ValidObject(.vPos_scrollObj) <> 0 Then
                 gMethod_vPos_scrollObj_Enabled = 0
-                .vPos_scrollObj.Value = 15000   ' Set value between zero and 30000.
                 .vPos_scrollObj.Minimum = 0
                 .vPos_scrollObj.Maximum = CInt(30000 + .vPos_scrollObj.LargeChange - 1)
                 .vPos_scrollObj.SmallChange = 1500    ' used for arrow buttons
@@ -538,6 +537,7 @@ Module Display_Utilities
                 ' at its middle, 15000.
                 .vPos_scrollObj.Maximum = CInt(.vPos_scrollObj.Maximum + ibEnd_xEU - .vPos_scrollObj.LargeChange)
                 .vPos_scrollObj.LargeChange = ibEnd_xEU
+                .vPos_scrollObj.Value = 15000   ' Set value between zero and 30000.
                 gMethod_vPos_scrollObj_Enabled = -1
             End If
 
@@ -929,7 +929,7 @@ Module Display_Utilities
                 .dataArrayX.firstPt_Xunits = .dataArrayY.firstPt_Xunits
                 .dataArrayX.numValidPts = .dataArrayY.numValidPts
                 .dataArrayX.numBufferPts = .dataArrayY.numBufferPts
-                ReDim .dataArrayX.data(CInt(.dataArrayX.numBufferPts))
+                ReDim .dataArrayX.data(CInt(.dataArrayX.numBufferPts + 2))
             End If
             .dataArrayX.gcHandle = Nothing
             .dataArrayX.pinnedAddress = 0
@@ -1506,7 +1506,7 @@ IsNotValid:
                     iChgAbsolute = 0
                 End If
 
-                If iChgAbsolute > numValidPts_disp1 Then
+                If iChgAbsolute >= numValidPts_disp1 Then
                     iChgAbsolute = numValidPts_disp1 - 1
                 End If
 
@@ -1865,6 +1865,8 @@ IsNotValid:
                 ' Print each page
                 pDoc.Print()
             End If
+            printDerk.Dispose()
+            pDoc.Dispose()
 
         Catch e As Exception
             MessageBox.Show("There is a printing problem.  ", e.ToString())
