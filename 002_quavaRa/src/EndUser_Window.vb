@@ -29,8 +29,8 @@ Friend Class EndUser_Window
     Const chanData_Header_Top_rowNum As Long = ChanInfo_Top_rowNum + ChanInfo_numOfRows + 1
     Const chanData_Top_rowNum As Long = chanData_Header_Top_rowNum + 2
 
-    Public Declare Function FindWindow Lib "user32" Alias "FindWindowA" (ByRef lpClassName As String, ByVal lpWindowName As Long) As Long
-    Public Declare Function SendMessage Lib "user32" Alias "SendMessageA" (ByVal hWnd As Long, ByVal wMsg As Long, ByVal wParam As Long, ByVal lParam As Long) As Long
+    Public Declare Function FindWindow Lib "user32" Alias "FindWindowA" (ByVal lpClassName As String, ByVal lpWindowName As IntPtr) As IntPtr
+    Public Declare Function SendMessage Lib "user32" Alias "SendMessageA" (ByVal hWnd As IntPtr, ByVal wMsg As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As IntPtr
 
     Const gDebug As Integer = 0
     Public DebugPtNum As Integer = -1
@@ -282,7 +282,7 @@ ErrorHandler:
         Next i
         ' Borders span at least 8 columns, so a sheet with few channels still shows full-width
         ' section lines.
-        maxNumOfChanLabels_toWrite_200 = CInt(IIf((gNumDigiCh < 8), 8, gNumDigiCh))
+        maxNumOfChanLabels_toWrite_200 = CInt(IIf((gNumDigiCh < 8), 8, gNumDigiCh + 1))
         OS_Func = "xlSheet.Range"
         xlSheet.Range( _
                         Get_Excel_xyCoord_Notation(1, 3), _
