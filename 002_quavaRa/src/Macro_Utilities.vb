@@ -170,7 +170,7 @@ Module Macro_Utilities
     End Function
 
     Public Function GET_SENSOR_TYPE(ByVal netNum As Byte, ByVal deviceNum As Byte, ByVal modNum As Byte, ByVal chanNum As Byte) As Short
-        Return (solriVik_Int32_ReturnRdValue(netNum, 0, 1, chanNum, -3, 1, 1, 0))
+        Return (solriVik_Int32_ReturnRdValue(netNum, deviceNum, modNum, chanNum, -3, 1, 1, 0))
     End Function
 
     Public Function GET_START_TIME_IN_SEC(ByVal netNum As Byte) As Double
@@ -359,22 +359,22 @@ Module Macro_Utilities
     End Function
 
     Public Function GET_CHANNEL_IN_OR_OUT_DIRECTION(ByVal netNum As Byte, ByVal devNum As Byte, ByVal modNum As Byte, ByVal chNum As Byte) As Short
-        Return (solriVik_Int32_ReturnRdValue(netNum, devNum, modNum, 1, 1, 1, 8021, 0))
+        Return (solriVik_Int32_ReturnRdValue(netNum, devNum, modNum, chNum, 1, 1, 8021, 0))
     End Function
 
     Public Function GET_CHANNEL_CATEGORY(ByVal netNum As Byte, ByVal devNum As Byte, ByVal modNum As Byte, ByVal chNum As Byte) As Short
-        Return (solriVik_Int32_ReturnRdValue(netNum, devNum, modNum, 1, 1, 1, 8016, 0))
+        Return (solriVik_Int32_ReturnRdValue(netNum, devNum, modNum, chNum, 1, 1, 8016, 0))
     End Function
 
     Public Function GET_CHANNEL_TYPE(ByVal netNum As Byte, ByVal devNum As Byte, ByVal modNum As Byte, ByVal chNum As Byte) As Short
-        Return (solriVik_Int32_ReturnRdValue(netNum, devNum, modNum, 1, 1, 1, 8015, 0))
+        Return (solriVik_Int32_ReturnRdValue(netNum, devNum, modNum, chNum, 1, 1, 8015, 0))
     End Function
     Public Function GET_CHANNEL_DIRECTION_FLAGS(ByVal netNum As Byte, ByVal devNum As Byte, ByVal modNum As Byte, ByVal chNum As Byte) As Integer
-        Return (solriVik_Int32_ReturnRdValue(netNum, devNum, modNum, 1, 1, 1, 8054, 0))
+        Return (solriVik_Int32_ReturnRdValue(netNum, devNum, modNum, chNum, 1, 1, 8054, 0))
     End Function
 
     Public Function GET_CHANNEL_APPLICATION_FLAGS(ByVal netNum As Byte, ByVal devNum As Byte, ByVal modNum As Byte, ByVal chNum As Byte) As Integer
-        Return (solriVik_Int32_ReturnRdValue(netNum, devNum, modNum, 1, 1, 1, 8057, 0))
+        Return (solriVik_Int32_ReturnRdValue(netNum, devNum, modNum, chNum, 1, 1, 8057, 0))
     End Function
     Public Function GET_CHANNEL_NAME(ByVal netNum As Byte, ByVal devNum As Byte, ByVal modNum As Byte, ByVal chNum As Byte) As String
         Dim VB_String As String = ""
@@ -385,15 +385,15 @@ Module Macro_Utilities
     End Function
 
     Public Function GET_CHANNEL_DIGITIZEABLE(ByVal netNum As Byte, ByVal devNum As Byte, ByVal modNum As Byte, ByVal chNum As Byte) As Short
-        Return (solriVik_Int32_ReturnRdValue(netNum, devNum, modNum, 1, 1, 1, 8025, 0))
+        Return (solriVik_Int32_ReturnRdValue(netNum, devNum, modNum, chNum, 1, 1, 8025, 0))
     End Function
 
     Public Function GET_CHANNEL_UPDATE_STATUS(ByVal netNum As Byte, ByVal devNum As Byte, ByVal modNum As Byte, ByVal chNum As Byte) As Short
-        Return (solriVik_Int32_ReturnRdValue(netNum, devNum, modNum, 1, 1, 1, 8056, 0))
+        Return (solriVik_Int32_ReturnRdValue(netNum, devNum, modNum, chNum, 1, 1, 8056, 0))
     End Function
 
     Public Function SET_CHANNEL_UPDATE_STATUS(ByVal netNum As Byte, ByVal devNum As Byte, ByVal modNum As Byte, ByVal chNum As Byte, ByVal channelUpdating_ON_or_OFF As Short) As Short
-        Return (solriVik_Int32_ReturnRdValue(netNum, devNum, modNum, 1, 1, 1, 8055, channelUpdating_ON_or_OFF))
+        Return (solriVik_Int32_ReturnRdValue(netNum, devNum, modNum, chNum, 1, 1, 8055, channelUpdating_ON_or_OFF))
     End Function
 
     Public Function GET_MODULE_MODEL_NUMBER(ByVal netNum As Byte, ByVal devNum As Byte, ByVal modNum As Byte) As Integer
