@@ -155,6 +155,7 @@ Module Digitize_Utilities
                 gSegmentStart_ptNum = gPointToPullindex_base1 - 1  'We assume the driver returned a base one index, and just above we have shifted it to zero indexing.
                 gSegmentEnd_ptNum = gSegmentStart_ptNum + gNumPointsToPull - 1
                 If gSegmentEnd_ptNum > gPtsPerScan_currentData - 1 Then gSegmentEnd_ptNum = gPtsPerScan_currentData - 1
+                scanNum_base0 = gScanNumberToPull_base1 - 1
                 ' The valid count grows with each segment, so a whole-scan plot at 170 covers 0 to
                 ' end.
                 gDigiChan(ch).dataArrayY.numValidPts = gSegmentEnd_ptNum + 1
@@ -617,7 +618,8 @@ normalExit:
 
 NormalExit:
 
-        Digitize_solriVik_Data = VbDataBuffers_DetachFromDLLUserBuffers(numDigiCh, digiChAddr)
+        don = VbDataBuffers_DetachFromDLLUserBuffers(numDigiCh, digiChAddr)
+        If Digitize_solriVik_Data = 0 Then Digitize_solriVik_Data = don
 
     End Function
 
