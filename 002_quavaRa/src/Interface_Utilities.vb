@@ -294,11 +294,13 @@ Module Interface_Utilities
         cStr_arraySize = cString.Length
 
         ' StringToHGlobalAnsi allocates unmanaged memory that ends in a zero byte. That memory is
-        ' released only by the FreeHGlobal call below.
+        ' released only by the FreeHGlobal calls below.
         VbStr_dataAddrP = System.Runtime.InteropServices.Marshal.StringToHGlobalAnsi(VB_string)
         VbStr_dataAddr = VbStr_dataAddrP.ToInt64
         VbStr_strLen = VB_string.Length
         If VbStr_strLen > cStr_arraySize - 1 Then
+            cString_ArrayDataAddrHandle.Free()
+            Runtime.InteropServices.Marshal.FreeHGlobal(VbStr_dataAddrP)
             Throw New Exception("cStr in Copy_VbStr_TO_cStr() needs to be longer")
         End If
 
@@ -857,7 +859,7 @@ OUT_Get_iWp_LicenseState_Safe:
 
                 ' Channels are left disabled after a load, just as the save path disables them.
                 addReturn = DisableAllChannelsForDigitizing()
-                If ErrorHere(addReturn, "ctd2") Then Exit Sub
+                If ErrorHere(addReturn, "ctd2") Then FileClose(fileNbr) : Exit Sub
             End If
         End If
         If (do_Save_Else_Load And doDisplayBoxInfo) Then
@@ -1376,7 +1378,7 @@ OUT_solriVikError_TO_OSErr:
         Dim ErrMsg As String
 
         ErrMsg = ErrorToString()
-        If ErrMsg Then
+        If ErrMsg <> "" Then
             GoTo ERR_OSErr_TO_solriVikError
         Else
             Return IIf(osErr = 0, CShort(0), CShort(1))
