@@ -177,10 +177,10 @@ ErrorHandler:
         Dim deviceNum As Short
         Dim netNum As Short
         Dim er As Short
-        Dim maxNumOfChanLabels_toWrite_200 As Integer
+        Dim lastBorderColumnNum As Integer
         Dim i As Short
         Dim chanDescript As String = ""
-        Dim slopeIntercept As String = ""
+        Dim userName As String = ""
         Dim OS_Func As String = ""
         Dim Units As String = ""
         Dim pointsPerScan As Int64
@@ -252,19 +252,19 @@ ErrorHandler:
             chanNum = gDigiChan(i).chanNum '// channel number 
 
             'caption text that solriVik built.
-            er = solriVik_VB_GetFieldcStr(gDigiChan(i), -6, 5, chanDescript)
+            er = solriVik_VB_GetFieldcStr(gDigiChan(i), sgt_General, fldNum_General_chanName, chanDescript)
             ' Rows 1-2 repeat each channel's description and units in the header pane above the
             ' split.
-            xlSheet.Cells(1, 2 + i) = chanDescript
-            er = solriVik_VB_GetFieldcStr(gDigiChan(i), -6, 2, Units)
-            xlSheet.Cells(2, 2 + i) = Units
+            xlSheet.Cells(Header_Top_rowNum, 2 + i) = chanDescript
+            er = solriVik_VB_GetFieldcStr(gDigiChan(i), sgt_General, fldNum_General_unitsLabel, Units)
+            xlSheet.Cells(Header_Top_rowNum + 1, 2 + i) = Units
             xlSheet.Cells(ChanInfo_Top_rowNum, 2 + i) = Now
 
             xlSheet.Cells(ChanInfo_Top_rowNum + 1, 2 + i) = chanDescript
 
             'username 
-            er = solriVik_VB_GetFieldcStr(gDigiChan(i), -6, 3, slopeIntercept)
-            xlSheet.Cells(ChanInfo_Top_rowNum + 2, 2 + i) = slopeIntercept
+            er = solriVik_VB_GetFieldcStr(gDigiChan(i), sgt_General, fldNum_General_userName, userName)
+            xlSheet.Cells(ChanInfo_Top_rowNum + 2, 2 + i) = userName
 
             xlSheet.Cells(ChanInfo_Top_rowNum + 3, 2 + i) = Units
             xlSheet.Cells(ChanInfo_Top_rowNum + 4, 2 + i) = "Seconds"
@@ -282,26 +282,26 @@ ErrorHandler:
         Next i
         ' Borders span at least 8 columns, so a sheet with few channels still shows full-width
         ' section lines.
-        maxNumOfChanLabels_toWrite_200 = CInt(IIf((gNumDigiCh < 8), 8, gNumDigiCh + 1))
+        lastBorderColumnNum = CInt(IIf((gNumDigiCh < 8), 8, gNumDigiCh + 1))
         OS_Func = "xlSheet.Range"
         xlSheet.Range( _
-                        Get_Excel_xyCoord_Notation(1, 3), _
-                        Get_Excel_xyCoord_Notation(maxNumOfChanLabels_toWrite_200, 3)).Borders(Excel.XlBordersIndex.xlEdgeTop).Weight = 3
+                        Get_Excel_xyCoord_Notation(1, NotesInfo_Top_rowNum), _
+                        Get_Excel_xyCoord_Notation(lastBorderColumnNum, NotesInfo_Top_rowNum)).Borders(Excel.XlBordersIndex.xlEdgeTop).Weight = 3
         xlSheet.Range( _
-                        Get_Excel_xyCoord_Notation(1, 3), _
-                        Get_Excel_xyCoord_Notation(maxNumOfChanLabels_toWrite_200, 3)).Borders(Excel.XlBordersIndex.xlEdgeTop).Color = RGB(0, 0, 255)
+                        Get_Excel_xyCoord_Notation(1, NotesInfo_Top_rowNum), _
+                        Get_Excel_xyCoord_Notation(lastBorderColumnNum, NotesInfo_Top_rowNum)).Borders(Excel.XlBordersIndex.xlEdgeTop).Color = RGB(0, 0, 255)
         xlSheet.Range( _
-                        Get_Excel_xyCoord_Notation(1, 8), _
-                        Get_Excel_xyCoord_Notation(maxNumOfChanLabels_toWrite_200, 8)).Borders(Excel.XlBordersIndex.xlEdgeTop).Weight = 3
+                        Get_Excel_xyCoord_Notation(1, ChanInfo_Header_Top_rowNum), _
+                        Get_Excel_xyCoord_Notation(lastBorderColumnNum, ChanInfo_Header_Top_rowNum)).Borders(Excel.XlBordersIndex.xlEdgeTop).Weight = 3
         xlSheet.Range( _
-                        Get_Excel_xyCoord_Notation(1, 8), _
-                        Get_Excel_xyCoord_Notation(maxNumOfChanLabels_toWrite_200, 8)).Borders(Excel.XlBordersIndex.xlEdgeTop).Color = RGB(0, 0, 255)
-        xlSheet.Range( _
-                        Get_Excel_xyCoord_Notation(1, chanData_Header_Top_rowNum), _
-                        Get_Excel_xyCoord_Notation(maxNumOfChanLabels_toWrite_200, chanData_Header_Top_rowNum)).Borders(Excel.XlBordersIndex.xlEdgeTop).Weight = 3
+                        Get_Excel_xyCoord_Notation(1, ChanInfo_Header_Top_rowNum), _
+                        Get_Excel_xyCoord_Notation(lastBorderColumnNum, ChanInfo_Header_Top_rowNum)).Borders(Excel.XlBordersIndex.xlEdgeTop).Color = RGB(0, 0, 255)
         xlSheet.Range( _
                         Get_Excel_xyCoord_Notation(1, chanData_Header_Top_rowNum), _
-                        Get_Excel_xyCoord_Notation(maxNumOfChanLabels_toWrite_200, chanData_Header_Top_rowNum)).Borders(Excel.XlBordersIndex.xlEdgeTop).Color = RGB(0, 0, 255)
+                        Get_Excel_xyCoord_Notation(lastBorderColumnNum, chanData_Header_Top_rowNum)).Borders(Excel.XlBordersIndex.xlEdgeTop).Weight = 3
+        xlSheet.Range( _
+                        Get_Excel_xyCoord_Notation(1, chanData_Header_Top_rowNum), _
+                        Get_Excel_xyCoord_Notation(lastBorderColumnNum, chanData_Header_Top_rowNum)).Borders(Excel.XlBordersIndex.xlEdgeTop).Color = RGB(0, 0, 255)
 
         ' Columns A through gNumDigiCh + 1 cover the label column plus one column per channel.
         xlSheet.Range( _
@@ -401,7 +401,7 @@ ErrorHandler:
         ' If no Excel main window is found, the routine returns silently and Excel is still made
         ' visible by the caller.
         If Not (er = 0 And hWnd <> 0) Then 'We can't find it, how'd we get here?
-            GoTo blue_Excel_failed
+            GoTo Excel_not_found
         End If
 
         'Set focus to EXCEL.EXE - it's already running
@@ -412,7 +412,7 @@ ErrorHandler:
         End If
         Exit Sub
 
-blue_Excel_failed: 
+Excel_not_found: 
     End Sub
 
     Sub ShutDownOurLinkToExcel()
@@ -682,12 +682,12 @@ ErrorHandler:
 
 
     Private Sub Load_button_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles LoadSetup.Click
-        SaveOrLoad_DataAndState(-1, 2, _
+        SaveOrLoad_DataAndState(-1, iLoad, _
                                      -1, -1, -1, _
                          -1, -1, gEndUser_GRAPHICS)
     End Sub
     Private Sub Save_button_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles SaveSetup.Click
-        SaveOrLoad_DataAndState(-1, 1, _
+        SaveOrLoad_DataAndState(-1, iSave, _
                          -1, -1, -1, _
                          -1, -1, gEndUser_GRAPHICS)
     End Sub

@@ -68,7 +68,7 @@ Partial Friend Class elvoBex_Setup_Dialog
         ' value to be equal to the ptsPerScan_nextDigi value. To accomplish the latter, this
         ' routine will utilize Digitize_Utilities.gPtsPerScan relevant functions...
 
-        Dim indexChannel As Short
+        Dim indexBox As Short
         Dim iter As Short
             ' Variable for tracking which display-box is currently under consideration
 
@@ -94,13 +94,13 @@ Partial Friend Class elvoBex_Setup_Dialog
         Next iter
 
         ' Make certain that any DISPLAY BOXES that are on auto-add are current with the STORE array...
-        For indexChannel = 0 To gNumBoxes - 1
-            ' Boxes whose autoAddPolicy is 1 are left as they are.
-            If (gBox(indexChannel).autoAddPolicy <> 1) Then
-                Call AutoAddChannelsToThisDisplayBox(indexChannel, gEndUser_GRAPHICS)
+        For indexBox = 0 To gNumBoxes - 1
+            ' Boxes on hAutoAddNone are left as they are.
+            If (gBox(indexBox).autoAddPolicy <> hAutoAddNone) Then
+                Call AutoAddChannelsToThisDisplayBox(indexBox, gEndUser_GRAPHICS)
             End If
 
-        Next indexChannel
+        Next indexBox
 
         ' Reset & Redraw display
         Call Reset_Controls_AllBoxes(11, gEndUser_GRAPHICS)
@@ -112,6 +112,6 @@ Partial Friend Class elvoBex_Setup_Dialog
     End Sub
     Private Sub TriggerSetup_Button_Click(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles TriggerSetup_Button.Click
         ' -----------------------------------------------------------------------------------------------
-		Call Open_elvoBex_Window_VB(10)
+		Call Open_elvoBex_Window_VB(solriVikCM_OpenWindow_RecTrigger)
     End Sub
 End Class
