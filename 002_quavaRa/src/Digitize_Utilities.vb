@@ -67,29 +67,16 @@ Module Digitize_Utilities
     End Sub
 
     Public Function DigitizeProcess_ServiceIncomingData() As Int16
-        Dim i As Int32
         Dim ch As Int32
         Dim bNum As Int32
         Dim dNum As Int32
         Dim redrawBlock As Int16 'True or False - used as a boolean.
-        Dim massageType As Int16 'True or False - used as a boolean.
-        Dim onScans As Int16 'True or False - used as a boolean.
         Dim don As Boolean
         Dim scanNum_base0 As Int64
-        Dim segLength As Int64
-        Dim faNum As Int64
-        Dim errMessage As String
         Dim fftOrder As Int32
-        Dim massPtIndex_base1 As Int32
-        Dim numDrawEnablePts As Int64
-        Dim doRedrawBlock As Boolean
+        Dim numCalculatedMagnitudes As Int32
         Dim errCode As Int32
 
-        Dim faName As String
-        Dim bnum32 As Int32
-        Dim dnum32 As Int32
-        Dim whichCh As Int16
-        Dim digiCh32 As Int32
 
         ' Timer ticks can arrive while an earlier tick is still inside this routine. Such a tick
         ' is counted and returns 0 at once, without touching the driver or the shared segment
@@ -170,7 +157,7 @@ Module Digitize_Utilities
                     ' Uses the largest power of two that fits in the points pulled so far. For
                     ' example, 1000 points gives order 9, which is 512 samples.
                     fftOrder = CInt(Int(Math.Log(gSegmentEnd_ptNum + 1) / Math.Log(2)))
-                    FFT_DataArray(gDigiChan(ch).dataArrayY, CShort(fftOrder), massPtIndex_base1, gSampleRate_currentData)
+                    FFT_DataArray(gDigiChan(ch).dataArrayY, CShort(fftOrder), numCalculatedMagnitudes, gSampleRate_currentData)
                 End If
 
                 ' Runs only when both the channel's flag and the global flag are set.
@@ -239,11 +226,8 @@ normalExit:
     ''' optionally rebuild the list from the network page and auto-add channels to boxes.
     ''' </summary>
     Public Sub METHOD_Channels_Button_Click()
-        Dim i As Int32
         Dim don As Int32
         Dim b As Int32
-        Dim errMessage As String
-        Dim digiListIsCopiedFromNetwork As Int32
 
         If gCurrentlyDigitizing Then
             MsgBox("We cannot open this window while digitizing.")
@@ -259,18 +243,16 @@ normalExit:
         VbDataBuffers_CopyToDLLDvrBuffers()
 
         ' Open elvoBex box.
-        Open_elvoBex_Window_VB(2)
+        Open_elvoBex_Window_VB(solriVikCM_OpenWindow_Network)
 
         If gCopyChannelsFromNetworkPage Then
-            digiListIsCopiedFromNetwork = 1
-            ' The 1 passed as massageType equals jNoMassage.
-            DigitizeList_CopyFromDriverDLL(CShort(digiListIsCopiedFromNetwork), CShort(gRun_EndUser_SegmentProcessor))
+            DigitizeList_CopyFromDriverDLL(jNoMassage, CShort(gRun_EndUser_SegmentProcessor))
 
             'Let's now go through some of the properties that are going
             'to affect the buffer allocaiton.
             For b = 0 To gNumBoxes - 1
-                ' Boxes whose auto-add policy is 1 are left as they are.
-                If (gBox(b).autoAddPolicy <> 1) Then
+                ' Boxes on hAutoAddNone are left as they are.
+                If (gBox(b).autoAddPolicy <> hAutoAddNone) Then
                     AutoAddChannelsToThisDisplayBox(CShort(b), gEndUser_GRAPHICS)
                     Redraw_OneBox(CShort(b), gEndUser_GRAPHICS)
                 End If
@@ -316,7 +298,6 @@ normalExit:
     ''' Defaults are 1 scan of 1000 points at 10000 Hz, which is 0.1 s per scan.
     ''' </summary>
     Public Sub Digitize_Initialize()
-        Dim errMessage As String
 
         gNumDigiCh = 0
         gNumScans = 1
@@ -359,7 +340,6 @@ normalExit:
         Dim don As Int16
         Dim SaveCopy As Int16
         Dim Loaded As Int16
-        Dim i As Int16
 
         DigitizeList_AddOneItem = 0
 
@@ -400,7 +380,6 @@ normalExit:
     End Function
 
     Public Sub DigitizeList_ResetDataArray(ByVal cNum As Int32)
-        Dim massagePtsPerScan As Long
         Dim ftOrder As Int32
         Dim numPowerAvgPts As Int64
         Dim i As Int64
@@ -481,48 +460,36 @@ normalExit:
     Public Function Digitize_solriVik_Data(ByVal processOneScanAtATime As Int16, ByVal ptsPerScan As Long, ByVal ptsPerSecPerChan As Long, ByVal numScans As Long, ByRef numDigiCh As Int16, ByVal stripChartRecorder As Int16, ByRef digiChAddr() As chAddr) As Int16
         Dim ch As Int16
         Dim don As Int16
-        Dim pNum As Int16
-        Dim dNum As Int16
-        Dim bNum1 As Int16
-        Dim dNum1 As Int16
-        Dim gcAddress As Int64
-        Dim segLength As Int64
+        Dim netNum As Int16
+        Dim devNum As Int16
+        Dim modNum As Int16
+        Dim chanNum As Int16
+        Dim segmentStart_ptNum As Int64
         Dim bufferStartingIndexP As Int64
         Dim bufferStartingIndex_base1 As Int64
-        Dim bufferSegmentEndIndex_base1 As Int64
-        Dim scanNum_base0 As Int64
+        Dim segmentEnd_ptNum As Int64
         Dim numPtsPulled As Int64
         Dim scanNumberBeingPulled_base0 As Int64
         Dim insufData As Int16
-        Dim errMessage As String
         Dim ptNum As Int64
         Dim goingToScreamWhileTimingOut As Short
-        Dim numDrawEnablePts As Int64
-        Dim pulze1 As Double
+        Dim triggerThreshold As Double
         Dim tempLoaded As chAddr
         Dim trigNet As Int16
         Dim trigDev As Int16
         Dim trigMod As Int16
         Dim trigChan As Int16
-        Dim acqDevice As Double
         Dim wholeScanSeg1 As Int16
         Dim processScans As Int16
         Dim processSegs As Int16
         Dim dataIsFromTimed As Int16
         Dim dataValValues(10) As Int16
-        Dim validScan As Boolean
         Dim val As Double
-        Dim sum As Double
-        Dim firstCh As Int16
-        Dim ptsToPullInOneScan As Int64
-        Dim numPtsPulledInOneScan As Int64
-        Dim indexOfPtInOneScan As Int64
         Dim lastDataAccess As Int16
         Dim ch_pulled_the_pt_to_the_end As Int16
         Dim lastScanNumPulled_base1 As Int64
         Dim lastScanNumPushed_base1 As Int64
         Dim sumThisCh As Int16
-        Dim dataToBePulledCh As chAddr
 
         Digitize_solriVik_Data = 0
 
@@ -538,8 +505,8 @@ normalExit:
 
         'Must make sure each channel we are unpacking to is enabled.
         For ch = 0 To numDigiCh - 1
-            GetChannelAddress(digiChAddr(ch).chAddrDLL, pNum, dNum, bNum1, dNum1)
-            don = THIS_CHANNEL_EXISTS(pNum, dNum, bNum1, dNum1)
+            GetChannelAddress(digiChAddr(ch).chAddrDLL, netNum, devNum, modNum, chanNum)
+            don = THIS_CHANNEL_EXISTS(netNum, devNum, modNum, chanNum)
             If don = 0 Then
                 NotifyWeCannotLocateThisChannel(digiChAddr(ch).chAddrDLL)
                 Exit Function
@@ -572,14 +539,14 @@ normalExit:
             trigChan = 1
             don = LoadChannelAddress_VB(tempLoaded, trigNet, trigDev, trigMod, trigChan)
 
-            pulze1 = 0
-            Digitize_solriVik_Data = Set_solriVik_TRIGGER_Parameters(1, CSng(pulze1), 1, 0, tempLoaded.chAddrDLL)
+            triggerThreshold = 0
+            Digitize_solriVik_Data = Set_solriVik_TRIGGER_Parameters(1, CSng(triggerThreshold), 1, 0, tempLoaded.chAddrDLL)
             If ErrorHere(Digitize_solriVik_Data, "Set_solriVik_TRIGGER_Parameters()") Then GoTo NormalExit
         End If
 
         'Begin the acquisition.
         goingToScreamWhileTimingOut = SHOW_MESSAGE_DIALOG_UPON_ERROR()
-        Digitize_solriVik_Data = PRESS_solriVik_BUTTON(1)
+        Digitize_solriVik_Data = PRESS_solriVik_BUTTON(solriVikCM_BtnPress_Record_Start)
         If ErrorHere(Digitize_solriVik_Data, "StartDigitizeCommand") Then GoTo NormalExit
 
         wholeScanSeg1 = 1
@@ -603,10 +570,10 @@ normalExit:
 
                     sumThisCh = 0
                     If sumThisCh <> 0 Then
-                        segLength = bufferStartingIndex_base1 - 1    'We assume the driver returned a base one index, and just above we have shifted it to zero indexing.
-                        bufferSegmentEndIndex_base1 = segLength + numPtsPulled - 1
+                        segmentStart_ptNum = bufferStartingIndex_base1 - 1    'We assume the driver returned a base one index, and just above we have shifted it to zero indexing.
+                        segmentEnd_ptNum = segmentStart_ptNum + numPtsPulled - 1
 
-                        For ptNum = segLength To bufferSegmentEndIndex_base1
+                        For ptNum = segmentStart_ptNum To segmentEnd_ptNum
                             val = gDigiChan(ch).dataArrayY.data(ptNum)
                         Next ptNum
                     End If
@@ -666,7 +633,7 @@ NormalExit:
         er = VbDataBuffers_AttachToDLLUserBuffers(gNumDigiCh, gDigiChan, gPtsPerScan_currentData)
         If ErrorHere(er, "VbDataBuffers_AttachToDLLUserBuffers()") Then GoTo ErrorExit
 
-        er = PRESS_solriVik_BUTTON(1)
+        er = PRESS_solriVik_BUTTON(solriVikCM_BtnPress_Record_Start)
         If ErrorHere(er, "StartDigitizeCommand") Then GoTo ErrorExit
 
         gCurrentlyDigitizing = True
@@ -696,7 +663,6 @@ ErrorExit:
     Public Function DigitizeProcess_Stop() As Short
         Dim ch As Short
         Dim ctr As Int32
-        Dim errMessage As String
         DigitizeProcess_Stop = 0
 
         If gCurrentlyDigitizing = False Then
@@ -704,7 +670,7 @@ ErrorExit:
             Exit Function
         End If
 
-        PRESS_solriVik_BUTTON(2)
+        PRESS_solriVik_BUTTON(solriVikCM_BtnPress_Record_Stop)
 
         ctr = 0
         ' Polls the controller until it reports it has stopped. After 100000 polls the program is
@@ -742,11 +708,6 @@ ErrorExit:
     ''' </summary>
     Public Function VbDataBuffers_AttachToDLLUserBuffers(ByRef numDigiCh As Int16, ByRef digiChAddr() As chAddr, ByVal ptsPerScan As Int32) As Int16
         Dim ch As Int16
-        Dim don As Int16
-        Dim doubleVal As Double
-        Dim faultCode As Int16
-        Dim location As Int32
-        Dim errMessage As String
         Dim userMemBuffSizeInBytes As Int64
 
         VbDataBuffers_AttachToDLLUserBuffers = DisableAllChannelsForDigitizing()
@@ -765,14 +726,14 @@ ErrorExit:
                 .dataArrayY.arrayIsPinned = True
 
                 'Set the fields of our dll channel.
-                VbDataBuffers_AttachToDLLUserBuffers = SetField_int64(.chAddrDLL, -16, 2, .dataArrayY.pinnedAddress)
+                VbDataBuffers_AttachToDLLUserBuffers = SetField_int64(.chAddrDLL, sgt_UserRamBuffer, fldNum_UserBuffer_UserBufferAddr, .dataArrayY.pinnedAddress)
                 If ErrorHere(VbDataBuffers_AttachToDLLUserBuffers, "SetField_int32(userAddr)") Then GoTo CleanExit
                 ' Four bytes per point. For example, 1000 points per scan is 4000 bytes.
-                userMemBuffSizeInBytes = 4 * ptsPerScan
-                VbDataBuffers_AttachToDLLUserBuffers = SetField_int64(.chAddrDLL, -16, 3, userMemBuffSizeInBytes)
+                userMemBuffSizeInBytes = iSizeOf4Byte * ptsPerScan
+                VbDataBuffers_AttachToDLLUserBuffers = SetField_int64(.chAddrDLL, sgt_UserRamBuffer, fldNum_UserBuffer_UserPtrSizeInBytes, userMemBuffSizeInBytes)
                 If ErrorHere(VbDataBuffers_AttachToDLLUserBuffers, "SetField_int32(userBuffSize)") Then GoTo CleanExit
 
-                VbDataBuffers_AttachToDLLUserBuffers = SetField_int32(.chAddrDLL, -16, 1, 1)
+                VbDataBuffers_AttachToDLLUserBuffers = SetField_int32(.chAddrDLL, sgt_UserRamBuffer, fldNum_UserBuffer_DigitizeOnOff, ion_gOnOffPopup_On)
                 If ErrorHere(VbDataBuffers_AttachToDLLUserBuffers, "SetField_int32(digitizeOnOff)") Then GoTo CleanExit
             End With
         Next ch
@@ -800,34 +761,34 @@ CleanExit:
 
 
         For ch = 0 To gNumDigiCh - 1
-            don = SetField_int32(gDigiChan(ch).chAddrDLL, -7, 1, 1)
+            don = SetField_int32(gDigiChan(ch).chAddrDLL, sgt_Display, fldNum_Display_dispOnOff, ion_gOnOffPopup_On)
             If ErrorHere(don, "ctd3") Then Exit Sub
         Next ch
 
         Call SET_UP_DIGITIZATION()
 
         For ch = 0 To gNumDigiCh - 1
-            sizeOfData = GetField_int64(gDigiChan(ch).chAddrDLL, -15, 3, don)
+            sizeOfData = GetField_int64(gDigiChan(ch).chAddrDLL, sgt_DriverRamBuffer, fldNum_DvrBuffer_BufferAddrSizeInBytes, don)
             If ErrorHere(don, "ctd6") Then Exit Sub
 
             ' Byte count of the valid points. For example, 1000 points is 4000 bytes. It must fit
             ' in the driver buffer size read above, or nothing more is copied.
-            numBytesToTransfer = gDigiChan(ch).dataArrayY.numValidPts * 4
+            numBytesToTransfer = gDigiChan(ch).dataArrayY.numValidPts * iSizeOf4Byte
             If numBytesToTransfer > sizeOfData Then
                 ErrorHere(1, "BufferTooSmall")
                 Exit Sub
             End If
 
-            windowsAddress = GetField_int64(gDigiChan(ch).chAddrDLL, -15, 2, don)
+            windowsAddress = GetField_int64(gDigiChan(ch).chAddrDLL, sgt_DriverRamBuffer, fldNum_DvrBuffer_BufferAddr, don)
             If ErrorHere(don, "ctd7") Then Exit Sub
 
             If numBytesToTransfer > 0 Then
-                sampleVal = gDigiChan(ch).dataArrayY.data(numBytesToTransfer / 4 - 1)
+                sampleVal = gDigiChan(ch).dataArrayY.data(numBytesToTransfer / iSizeOf4Byte - 1)
             End If
-            solriVik_memcopy_flt32_addr(gDigiChan(ch).dataArrayY.data, windowsAddress, numBytesToTransfer / 4)
+            solriVik_memcopy_flt32_addr(gDigiChan(ch).dataArrayY.data, windowsAddress, numBytesToTransfer / iSizeOf4Byte)
 
             'Set the elements inside of the buffer.
-            don = SetField_int64(gDigiChan(ch).chAddrDLL, -15, 5, (numBytesToTransfer / 4))
+            don = SetField_int64(gDigiChan(ch).chAddrDLL, sgt_DriverRamBuffer, fldNum_DvrBuffer_PtNumIn, (numBytesToTransfer / iSizeOf4Byte))
             If ErrorHere(don, "ctd8") Then Exit Sub
 
         Next ch
@@ -847,14 +808,14 @@ CleanExit:
 
         For ch = 0 To gNumDigiCh - 1
             With gDigiChan(ch)
-                windowsAddress = GetField_int64(gDigiChan(ch).chAddrDLL, -15, 2, don)
+                windowsAddress = GetField_int64(gDigiChan(ch).chAddrDLL, sgt_DriverRamBuffer, fldNum_DvrBuffer_BufferAddr, don)
                 If ErrorHere(don, "cfd1") Then Exit Sub
-                sizeOfDataBuff = GetField_int64(gDigiChan(ch).chAddrDLL, -15, 3, don)
+                sizeOfDataBuff = GetField_int64(gDigiChan(ch).chAddrDLL, sgt_DriverRamBuffer, fldNum_DvrBuffer_BufferAddrSizeInBytes, don)
                 If ErrorHere(don, "cfd2") Then Exit Sub
 
                 ' Converts bytes to points and caps them at our buffer length. For example, 8000
                 ' bytes is 2000 points, which are cut to 1002 when numBufferPts is 1002.
-                numFltsToTransfer = sizeOfDataBuff / 4
+                numFltsToTransfer = sizeOfDataBuff / iSizeOf4Byte
 
                 'Have to make sure we don't overrun our data buffer.
                 If numFltsToTransfer > .dataArrayY.numBufferPts Then numFltsToTransfer = .dataArrayY.numBufferPts
@@ -865,7 +826,7 @@ CleanExit:
                     solriVik_memcopy_addr_flt32(windowsAddress, .dataArrayY.data, numFltsToTransfer)
                 End If
 
-                don = SetField_int32(gDigiChan(ch).chAddrDLL, -7, 1, 2)
+                don = SetField_int32(gDigiChan(ch).chAddrDLL, sgt_Display, fldNum_Display_dispOnOff, ion_gOnOffPopup_Off)
                 If ErrorHere(don, "cfd3") Then Exit Sub
 
             End With
@@ -888,7 +849,7 @@ CleanExit:
             don = 0
             If (don <> 0) Then
                 'We want to make sure the control parameters are not at default or invalid settings.
-                dispOnState = GetField_int32(digiChAddr(ch).chAddrDLL, -15, 1, VbDataBuffers_DetachFromDLLUserBuffers)
+                dispOnState = GetField_int32(digiChAddr(ch).chAddrDLL, sgt_DriverRamBuffer, fldNum_DvrBuffer_DigitizeOnOff, VbDataBuffers_DetachFromDLLUserBuffers)
                 If ErrorHere(VbDataBuffers_DetachFromDLLUserBuffers, "SetField_int32(userAddr)") Then Exit Function
 
                 If dispOnState = 1 Then
@@ -896,7 +857,7 @@ CleanExit:
                 End If
 
                 'Lets look at the user address to see if its valid!
-                windowsAddress = GetField_int64(digiChAddr(ch).chAddrDLL, -15, 2, VbDataBuffers_DetachFromDLLUserBuffers)
+                windowsAddress = GetField_int64(digiChAddr(ch).chAddrDLL, sgt_DriverRamBuffer, fldNum_DvrBuffer_BufferAddr, VbDataBuffers_DetachFromDLLUserBuffers)
                 If ErrorHere(VbDataBuffers_DetachFromDLLUserBuffers, "SetField_int64(userAddr)") Then Exit Function
 
                 If windowsAddress <> 0 Then
@@ -904,13 +865,13 @@ CleanExit:
                 End If
             End If
 
-            VbDataBuffers_DetachFromDLLUserBuffers = SetField_int32(digiChAddr(ch).chAddrDLL, -7, 1, 1)
+            VbDataBuffers_DetachFromDLLUserBuffers = SetField_int32(digiChAddr(ch).chAddrDLL, sgt_Display, fldNum_Display_dispOnOff, ion_gOnOffPopup_On)
             If ErrorHere(VbDataBuffers_DetachFromDLLUserBuffers, "SetField_int32(dispOnOff)") Then Exit Function
-            VbDataBuffers_DetachFromDLLUserBuffers = SetField_int64(digiChAddr(ch).chAddrDLL, -16, 2, 0)
+            VbDataBuffers_DetachFromDLLUserBuffers = SetField_int64(digiChAddr(ch).chAddrDLL, sgt_UserRamBuffer, fldNum_UserBuffer_UserBufferAddr, 0)
             If ErrorHere(VbDataBuffers_DetachFromDLLUserBuffers, "SetField_int64(userAddr)") Then Exit Function
-            VbDataBuffers_DetachFromDLLUserBuffers = SetField_int64(digiChAddr(ch).chAddrDLL, -16, 3, 0)
+            VbDataBuffers_DetachFromDLLUserBuffers = SetField_int64(digiChAddr(ch).chAddrDLL, sgt_UserRamBuffer, fldNum_UserBuffer_UserPtrSizeInBytes, 0)
             If ErrorHere(VbDataBuffers_DetachFromDLLUserBuffers, "SetField_int64(userBuffSize)") Then Exit Function
-            VbDataBuffers_DetachFromDLLUserBuffers = SetField_int32(digiChAddr(ch).chAddrDLL, -16, 1, 2)
+            VbDataBuffers_DetachFromDLLUserBuffers = SetField_int32(digiChAddr(ch).chAddrDLL, sgt_UserRamBuffer, fldNum_UserBuffer_DigitizeOnOff, ion_gOnOffPopup_Off)
             If ErrorHere(VbDataBuffers_DetachFromDLLUserBuffers, "SetField_int32(userBuffSize)") Then Exit Function
 
             With gDigiChan(ch)
@@ -933,50 +894,50 @@ CleanExit:
     ''' channels, all base 1, and adds each channel whose digitize field reads 1.
     ''' </summary>
     Public Function DigitizeList_CopyFromDriverDLL(ByVal massageType As Int16, ByVal runEndUser_SegmentProcessor As Int16) As Int16
-        Dim pNum As Int16
-        Dim dNum As Int16
-        Dim bNum As Int16
-        Dim bNum1 As Int16
-        Dim pNum1 As Byte
-        Dim dNum1 As Byte
-        Dim ch1 As Byte
-        Dim ch As Byte
-        Dim don As Int16
-        Dim DigitizeLoaded As Int16
+        Dim numNetworks As Int16
+        Dim numModules As Int16
+        Dim fieldExists As Int16
+        Dim numDevices As Int16
+        Dim netNum As Byte
+        Dim devNum As Byte
+        Dim modNum As Byte
+        Dim chanNum As Byte
+        Dim numChannels As Int16
+        Dim digitizeOnOff As Int16
 
         DigitizeList_ResetList()
 
         'In this routine we loop through the different ch numbers
-        pNum = GET_NUMBER_OF_NETWORKS()
+        numNetworks = GET_NUMBER_OF_NETWORKS()
         If GotErrorOnLastRoutine("GET_NUMBER_OF_NETWORKS()") Then GoTo EndOfSub
 
         ' These loop variables are Bytes, so each count must be at most 255.
-        For pNum1 = 1 To pNum
-            bNum1 = GET_NUMBER_OF_DEVICES(pNum1)
+        For netNum = 1 To numNetworks
+            numDevices = GET_NUMBER_OF_DEVICES(netNum)
             If GotErrorOnLastRoutine("GET_NUMBER_OF_DEVICES()") Then GoTo EndOfSub
-            For dNum1 = 1 To bNum1
+            For devNum = 1 To numDevices
 
-                dNum = GET_NUMBER_OF_MODULES(pNum1, dNum1)
+                numModules = GET_NUMBER_OF_MODULES(netNum, devNum)
                 If GotErrorOnLastRoutine("GET_NUMBER_OF_MODULES()") Then GoTo EndOfSub
-                For ch1 = 1 To dNum
-                    don = GET_NUMBER_OF_CHANNELS(pNum1, dNum1, ch1)
+                For modNum = 1 To numModules
+                    numChannels = GET_NUMBER_OF_CHANNELS(netNum, devNum, modNum)
                     If GotErrorOnLastRoutine("GET_NUMBER_OF_CHANNELS()") Then GoTo EndOfSub
-                    For ch = 1 To don
+                    For chanNum = 1 To numChannels
 
-                        bNum = THIS_FIELD_EXISTS(pNum1, dNum1, ch1, ch, -7, 1)
-                        If (bNum <> jFalse) Then
+                        fieldExists = THIS_FIELD_EXISTS(netNum, devNum, modNum, chanNum, sgt_Display, fldNum_Display_dispOnOff)
+                        If (fieldExists <> jFalse) Then
 
-                            DigitizeLoaded = solriVik_int32(pNum1, dNum1, ch1, ch, -7, 1, 1, 0)
-                            If DigitizeLoaded = 1 Then
-                                DigitizeList_AddOneItem(pNum1, dNum1, ch1, ch, massageType, runEndUser_SegmentProcessor)
+                            digitizeOnOff = solriVik_int32(netNum, devNum, modNum, chanNum, sgt_Display, fldNum_Display_dispOnOff, intention_getValue, 0)
+                            If digitizeOnOff = ion_gOnOffPopup_On Then
+                                DigitizeList_AddOneItem(netNum, devNum, modNum, chanNum, massageType, runEndUser_SegmentProcessor)
                             End If
 
                         End If
 
-                    Next ch
-                Next ch1
-            Next dNum1
-        Next pNum1
+                    Next chanNum
+                Next modNum
+            Next devNum
+        Next netNum
 
 EndOfSub:
 
@@ -994,7 +955,7 @@ EndOfSub:
         If ErrorHere(don, "dpmasr0") Then GoTo ErrorExit
 
         For ch = 0 To gNumDigiCh - 1
-            don = SetField_int32(gDigiChan(ch).chAddrDLL, -7, 1, 1)
+            don = SetField_int32(gDigiChan(ch).chAddrDLL, sgt_Display, fldNum_Display_dispOnOff, ion_gOnOffPopup_On)
             If ErrorHere(don, "dpmasr1") Then GoTo ErrorExit
         Next ch
 
