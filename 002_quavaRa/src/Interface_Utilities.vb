@@ -182,7 +182,7 @@ Module Interface_Utilities
                                          ByRef arg_VB_string As String _
                                          ) As Short
 
-        solriVik_VB_GetFieldcStr = solriVik_VB_cString(chAddr.netNum, chAddr.deviceNum, chAddr.moduleNum, chAddr.chanNum, settingGroupNumOrType, fieldNum, 1, arg_VB_string)
+        solriVik_VB_GetFieldcStr = solriVik_VB_cString(chAddr.netNum, chAddr.deviceNum, chAddr.moduleNum, chAddr.chanNum, settingGroupNumOrType, fieldNum, intention_getValue, arg_VB_string)
     End Function
 
     ''' <summary>
@@ -195,7 +195,7 @@ Module Interface_Utilities
                                          ByRef arg_VB_string As String _
                                          ) As Short
 
-        solriVik_VB_SetFieldcStr = solriVik_VB_cString(chAddr.netNum, chAddr.deviceNum, chAddr.moduleNum, chAddr.chanNum, settingGroupNumOrType, fieldNum, 2, arg_VB_string)
+        solriVik_VB_SetFieldcStr = solriVik_VB_cString(chAddr.netNum, chAddr.deviceNum, chAddr.moduleNum, chAddr.chanNum, settingGroupNumOrType, fieldNum, intention_setValue, arg_VB_string)
     End Function
     ''' <summary>
     ''' numValidBytes counts bytes, while the array holds 2-byte Shorts, so 2000 bytes cover 1000
@@ -239,7 +239,7 @@ Module Interface_Utilities
     ''' <summary>
     ''' Moves a string between VB and a driver field through a fixed Char buffer. Both copy helpers
     ''' treat that buffer as raw ANSI bytes ended by a zero byte, not as UTF-16 characters.
-    ''' Intention 2 writes VB_string to the driver; any other value reads into VB_string.
+    ''' intention_setValue writes VB_string to the driver; any other value reads into VB_string.
     ''' </summary>
     Public Function solriVik_VB_cString(ByVal netNum As Byte, _
                                     ByVal deviceNum As Byte, _
@@ -256,7 +256,7 @@ Module Interface_Utilities
         Dim cString_ArrayDataAddr As Long
         Dim cString_ArrayDataAddrHandle As GCHandle
 
-        If intention = 2 Then Copy_VbStr_TO_cStr(VB_string, cString)
+        If intention = intention_setValue Then Copy_VbStr_TO_cStr(VB_string, cString)
 
         ' Pinning stops the garbage collector from moving the buffer while the native routine
         ' holds its address.
@@ -270,9 +270,9 @@ Module Interface_Utilities
         ' own.
         cString_ArrayDataAddrHandle.Free()      'Dispose of our pinning.
 
-        ' Any intention other than 2 is treated as a read, so VB_string is overwritten with what
+        ' Any intention other than intention_setValue is treated as a read, so VB_string is overwritten with what
         ' the driver left in the buffer.
-        If intention <> 2 Then Copy_cStr_TO_VbStr(cString, VB_string)
+        If intention <> intention_setValue Then Copy_cStr_TO_VbStr(cString, VB_string)
     End Function
 
     ''' <summary>
@@ -699,7 +699,7 @@ OUT_Get_iWp_LicenseState_Safe:
             '      VALUES. ALTHOUGH WE CAN GET THE SS VALUES, WE CANNOT GET THE ACTUAL INDEXES TO LOOP THROUGH...
             Call VbDataBuffers_CopyToDLLDvrBuffers()                        'Copy data & stop digitize as needed.
 
-            Call SetFieldValue_solriVik(0, 0, 1, 3, -19, 5, 4) 'We don't want to save here.
+            Call SetFieldValue_solriVik(0, 0, 1, 3, sgt_MasterDirectory, fldNum_Directory_FileType, 4) 'We don't want to save here.
             addReturn = Macro_Utilities.PRESS_solriVik_BUTTON(4)            'Press button 4 = Acquire
             ' Exiting here leaves nothing open, since the file is opened only further down.
             If ErrorHere(addReturn, "ss21") Then Exit Sub
@@ -707,13 +707,13 @@ OUT_Get_iWp_LicenseState_Safe:
             addReturn = DisableAllChannelsForDigitizing()
             If ErrorHere(addReturn, "ss22") Then Exit Sub
         Else
-            addReturn = Macro_Utilities.PRESS_solriVik_BUTTON(2 + 1)            'SetUp button 3 = Clear
+            addReturn = Macro_Utilities.PRESS_solriVik_BUTTON(3)            'SetUp button 3 = Clear
             If ErrorHere(addReturn, "ss23") Then Exit Sub
         End If
 
-        ' Intention 1 reads the folder path from the driver. The same path is later passed to
+        ' Reads the folder path from the driver. The same path is later passed to
         ' EndUser_SaveLoadResults.
-        Call solriVik_VB_cString(0, 0, 1, 3, -19, 1, 1, temp_cPath)
+        Call solriVik_VB_cString(0, 0, 1, 3, sgt_MasterDirectory, fldNum_Directory_PathName, intention_getValue, temp_cPath)
 
         fileNbr = FreeFile()
         If do_Save_Else_Load Then
@@ -1149,7 +1149,7 @@ LOCAL_ERR:
 
         Call Initialize_elvoBex_Software(demoPolicy)
 
-        endUser_form.Cursor = CType(started_with_this_cursor, System.Windows.Forms.Cursor)
+        endUser_form.Cursor = started_with_this_cursor
 
         Call Initialize_elvoBex_Displays(endUser_Class, endUser_form)   'Sub builds a bunch of boxes & sets their capacity
     End Sub
@@ -1285,7 +1285,7 @@ Check_PointA:
     End Sub
 #End Region
 
-#Region " Focus 1 - Initial OK "
+#Region " Program End, Driver Load and Error Conversion "
     ''' <summary>
     ''' Never returns: it ends with End. Order: show the message (skipped when empty), dispose the
     ''' digitize timer, close the driver unless loading it failed, close the displays, then end.
@@ -1314,15 +1314,12 @@ Check_PointA:
         'All elvoBex routines will fail unless the Driver is loaded.
         Dim driverIsInstalledOK As Short
         Dim Initialize_DLL_successfully As Short
-        Dim stopped_here As Integer = 0
         Dim resetDriver As Short
         Dim stopWholeThing_withMsgBox As Boolean
         Dim errMessage As String = ""
 
         stopWholeThing_withMsgBox = False
         driverIsInstalledOK = 1
-        Dim theNextScanIsTheLastOne As Short = 0
-        Dim theNextScanAccessWillPullToTheEndOfTheScan As Short = 0
         resetDriver = 1
 
         If IntPtr.Size = 4 Then         ' Returns 4 if the application is running in a 32-bit process, or 8 if it is running in a 64-bit process
