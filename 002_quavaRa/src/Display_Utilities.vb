@@ -179,10 +179,6 @@ Module Display_Utilities
         Public clrBeforePlot As Short  ' if clrBeforePlot>0 then clear display before plot (good for
         ' restarting plot or redrawing display
         Public name As String  ' used for labeling
-        ''' <summary>
-        ''' Code also tests the literals 1 and 2, so these values must stay equal to kYindexDisplay
-        ''' and kXYDisplay.
-        ''' </summary>
         Public displayType As Short  ' thisDisp.displayType = 1 --> y versus point index
         ' thisDisp.displayType = 2 --> xy display
         ' Marker labelling.  For x-Coord of a Marker display {xEU,yEU} values
@@ -262,12 +258,10 @@ Module Display_Utilities
     ''' 3 screen pixels; on a 600 DPI printer that is 3 * 600 / 72 = 25 dots.
     ''' </summary>
     Public Function vSPACE_yPix(ByRef g_form As Graphics) As Short
-        Dim temp_Short As Short
         '************************************************************
         ' Description:  Routine to return the number of graphics *pixels* in 3 crt pixels
         '************************************************************
-        temp_Short = CShort(CrtPix_to_GraphicsPix(3, g_form))
-        Return temp_Short
+        Return CShort(CrtPix_to_GraphicsPix(3, g_form))
     End Function
     ''' <summary>
     ''' E.g. 3.14159 gives "3.142", 0.05 gives ".05" and 12345.67 gives "12345.7". Values under 1
@@ -279,27 +273,27 @@ Module Display_Utilities
         ' Description:  Convert a number into a string 6 characters wide
         '************************************************************
         ' RECTIFIER
-        Dim cNum As Double = Math.Abs(num)
-        If (cNum = 0) Then Return "0"
+        Dim absNum As Double = Math.Abs(num)
+        If (absNum = 0) Then Return "0"
 
-        If (cNum < 0.001) Then
+        If (absNum < 0.001) Then
             Return Format((num), "scientific")
-        ElseIf (cNum < 0.01) Then
+        ElseIf (absNum < 0.01) Then
             Return Format((num), ".######")
-        ElseIf (cNum < 0.1) Then
+        ElseIf (absNum < 0.1) Then
             Return Format((num), ".#####")
-        ElseIf (cNum < 1) Then
+        ElseIf (absNum < 1) Then
             Return Format((num), ".####")
 
-        ElseIf (cNum < 10) Then
+        ElseIf (absNum < 10) Then
             Return Format((num), "0.###")
-        ElseIf (cNum < 100) Then
+        ElseIf (absNum < 100) Then
             Return Format((num), "##.##")
-        ElseIf (cNum < 1000) Then
+        ElseIf (absNum < 1000) Then
             Return Format((num), "###.#")
-        ElseIf (cNum < 10000) Then
+        ElseIf (absNum < 10000) Then
             Return Format((num), "####.#")
-        ElseIf (cNum < 100000) Then
+        ElseIf (absNum < 100000) Then
             Return Format((num), "#####.#")
         Else
             Return Format((num), "scientific")
@@ -312,24 +306,24 @@ Module Display_Utilities
     ''' left edge.
     ''' </summary>
     Public Sub Reset_Controls_OneBox(ByVal bNum As Short, ByRef thisBox As DispBoxParm, ByRef thingsToReset As Short, ByRef g_form As Graphics)
-        Dim ibStart_xEU, ibEnd_xEU, ibMid_xEU, ib_xEU As Double
+        Dim ibStart_xEU, ibEnd_xEU, ibMid_xEU, ibCurrentMid_xEU As Double
         Dim iDisp As Short
-        Dim value_short As Short
+        Dim iMarker As Short
         Dim ptsPerXunit_thisDisp, ptsPerXunit_disp1, firstPt_Xunits_disp1 As Double
         Dim numValidPts_disp1 As Long
         Dim numValidPts_thisDisp As Long
         Dim firstPt_Xunits_thisDisp As Double
-        Dim hScale_scroll_KeyCode1 As Double
-        Dim new_xEU_Per_xCoord As Double
-        Dim hScale_scroll_KeyCode4 As Double
-        Dim hPos_scroll_KeyCode_lessHbar, hPos_scroll_KeyCodeGiven As Short
+        Dim ibBot_yEu As Double
+        Dim new_dispWidth_xEU As Double
+        Dim ibTop_yEu As Double
+        Dim hScaleIsOneScanWide, hPositionIsReset As Short
 
         If thisBox.numDisp <= 0 Then Exit Sub
 
         ' for hPos scrollObj
         Call GetDataParams(bNum, 0, ptsPerXunit_disp1, numValidPts_disp1, firstPt_Xunits_disp1)
 
-        hPos_scroll_KeyCodeGiven = 0
+        hPositionIsReset = 0
 
         ' reset HPos to zero
         If Not ((thingsToReset And reset_hPosition_toZero) = 0) Then
@@ -340,7 +334,7 @@ Module Display_Utilities
 
                 ' if static pic start with first pt -- dispLeft = 0
                 ' if xy display start at midpoint
-                If (thisBox.disp(TOP_DISPLAY_NUM).displayType = 1) Then
+                If (thisBox.disp(TOP_DISPLAY_NUM).displayType = kYindexDisplay) Then
                     ' timeWave
                     thisBox.hPos_scrollObj.Value = thisBox.hPos_scrollObj.Minimum
                 Else
@@ -351,37 +345,37 @@ Module Display_Utilities
                 thisBox.hPos_scroll_lastValue = CShort(thisBox.hPos_scrollObj.Value)
                 gMethod_hPos_scrollObj_Enabled = -1
             End If
-            hPos_scroll_KeyCodeGiven = -1
+            hPositionIsReset = -1
         End If
 
 
         ' used to set which horizontal scrollbar control things are enabled/disabled
-        hPos_scroll_KeyCode_lessHbar = CShort(IIf(Not ((thingsToReset And reset_hScale_toOneScanWideDisplays) = 0), True, False))
+        hScaleIsOneScanWide = CShort(IIf(Not ((thingsToReset And reset_hScale_toOneScanWideDisplays) = 0), True, False))
 
 
         ' The following code accomplishes its results by internal scaling of the xCoord_Per_xEU values
-        If Not (hPos_scroll_KeyCode_lessHbar = 0) Or Not (hPos_scroll_KeyCodeGiven = 0) Then
+        If Not (hScaleIsOneScanWide = 0) Or Not (hPositionIsReset = 0) Then
             ' E.g. 2048 valid points at 1024 points per unit give a width of 2 units. Zero points
             ' fall back to 1 unit.
-            new_xEU_Per_xCoord = numValidPts_disp1 / ptsPerXunit_disp1
-            If new_xEU_Per_xCoord < 1.0E-30 Then new_xEU_Per_xCoord = 1
+            new_dispWidth_xEU = numValidPts_disp1 / ptsPerXunit_disp1
+            If new_dispWidth_xEU < 1.0E-30 Then new_dispWidth_xEU = 1
 
             For iDisp = 0 To thisBox.numDisp - 1
                 With thisBox.disp(iDisp)
-                    If (.displayType = 1) Then
+                    If (.displayType = kYindexDisplay) Then
                         ' The position-to-zero bit starts y-vs-index displays at x 0; otherwise
                         ' the current left edge is kept.
-                        ibStart_xEU = CDbl(IIf(Not (hPos_scroll_KeyCodeGiven = 0), 0, .dispLeft_xEU))
-                        ibEnd_xEU = CDbl(IIf(Not (hPos_scroll_KeyCode_lessHbar = 0), ibStart_xEU + new_xEU_Per_xCoord, ibStart_xEU + (.dispRight_xEU - .dispLeft_xEU)))
+                        ibStart_xEU = CDbl(IIf(Not (hPositionIsReset = 0), 0, .dispLeft_xEU))
+                        ibEnd_xEU = CDbl(IIf(Not (hScaleIsOneScanWide = 0), ibStart_xEU + new_dispWidth_xEU, ibStart_xEU + (.dispRight_xEU - .dispLeft_xEU)))
                     Else
                         ' this is the XY Plot so put it "in the center"
-                        ib_xEU = .dispLeft_xEU + (.dispRight_xEU - .dispLeft_xEU) / 2
+                        ibCurrentMid_xEU = .dispLeft_xEU + (.dispRight_xEU - .dispLeft_xEU) / 2
                         ' The position-to-zero bit centers XY displays on 0; otherwise the current
                         ' center is kept.
-                        ibMid_xEU = CDbl(IIf(Not (hPos_scroll_KeyCodeGiven = 0), 0, ib_xEU))
-                        If Not (hPos_scroll_KeyCode_lessHbar = 0) Then
-                            ibStart_xEU = ibMid_xEU - new_xEU_Per_xCoord / 2.0
-                            ibEnd_xEU = ibMid_xEU + new_xEU_Per_xCoord / 2.0
+                        ibMid_xEU = CDbl(IIf(Not (hPositionIsReset = 0), 0, ibCurrentMid_xEU))
+                        If Not (hScaleIsOneScanWide = 0) Then
+                            ibStart_xEU = ibMid_xEU - new_dispWidth_xEU / 2.0
+                            ibEnd_xEU = ibMid_xEU + new_dispWidth_xEU / 2.0
                         Else
                             ibStart_xEU = ibMid_xEU - .dispWidth_xEU / 2.0
                             ibEnd_xEU = ibMid_xEU + .dispWidth_xEU / 2.0
@@ -419,7 +413,6 @@ Module Display_Utilities
         ' reset the PtsPerHSCALE to the value it was when the display was created
         If Not ((thingsToReset And reset_ptsPerHscale) = 0) Then
             For iDisp = 0 To thisBox.numDisp - 1
-                value_short = thisBox.disp(iDisp).cNum
                 Call GetDataParams(bNum, iDisp, ptsPerXunit_thisDisp, numValidPts_thisDisp, firstPt_Xunits_thisDisp)
                 Call hScale_SetPtsPerHscale_OneDisp(bNum, iDisp, ptsPerXunit_thisDisp)
             Next
@@ -453,21 +446,21 @@ Module Display_Utilities
                     gMethod_vPos_scrollObj_Enabled = -1
                 End If
 
-                hScale_scroll_KeyCode1 = thisBox.disp(iDisp).dispBot_yEu
-                hScale_scroll_KeyCode4 = thisBox.disp(iDisp).dispTop_yEu
-                thisBox.disp(iDisp).dispBot_yEu = hScale_scroll_KeyCode1 + 0.001
-                Call vScale_SetWithNew_yEU_values_OneDisp(bNum, iDisp, hScale_scroll_KeyCode4, hScale_scroll_KeyCode1, g_form)
+                ibBot_yEu = thisBox.disp(iDisp).dispBot_yEu
+                ibTop_yEu = thisBox.disp(iDisp).dispTop_yEu
+                thisBox.disp(iDisp).dispBot_yEu = ibBot_yEu + 0.001
+                Call vScale_SetWithNew_yEU_values_OneDisp(bNum, iDisp, ibTop_yEu, ibBot_yEu, g_form)
             Next iDisp
         End If
 
         ' Return the markers to display at the left-most edge.
         If Not ((thingsToReset And reset_mkrs_leftEdge) = 0) Then
             ' Markers move to display 0's left edge, with no previous position to erase.
-            For value_short = 0 To thisBox.numMkrs - 1
-                thisBox.markerPos_xEU(value_short) = thisBox.disp(0).dispLeft_xEU
-                thisBox.prevMarkerPos_xEU(value_short) = thisBox.disp(0).dispLeft_xEU  ' Initialize to left edge.
-                thisBox.markerPos_dNum(value_short) = 0
-                thisBox.prevMarkerPos_dNum(value_short) = NO_PREVIOUS_MKR
+            For iMarker = 0 To thisBox.numMkrs - 1
+                thisBox.markerPos_xEU(iMarker) = thisBox.disp(0).dispLeft_xEU
+                thisBox.prevMarkerPos_xEU(iMarker) = thisBox.disp(0).dispLeft_xEU  ' Initialize to left edge.
+                thisBox.markerPos_dNum(iMarker) = 0
+                thisBox.prevMarkerPos_dNum(iMarker) = NO_PREVIOUS_MKR
             Next
         End If
 
@@ -479,7 +472,7 @@ Module Display_Utilities
             If Not ValidObject(.vPos_scrollObj) Then Exit Sub
 
             ' make that which can be pressed be the Zero/Center button
-            If (KeyCode = 48) Then  ' zero character
+            If (KeyCode = Keys.D0) Then  ' zero character
                 .vPos_scrollObj.Value = CInt(.vPos_scrollObj.Minimum + (.vPos_scrollObj.Maximum - .vPos_scrollObj.LargeChange + 1 - .vPos_scrollObj.Minimum) * 0.5)
                 Call METHOD_vPos_scroll_Change(bNum)
             End If
@@ -490,8 +483,8 @@ Module Display_Utilities
     ''' Appends a box; gBox's upper bound ends up one past the last valid box index.
     ''' </summary>
     Public Sub Add_One_DisplayBox_To_Window(ByRef BoxObj_Panel As System.Windows.Forms.PictureBox, ByRef hPos_scroll_Panel As System.Windows.Forms.HScrollBar, ByRef vPos_scroll_Panel As System.Windows.Forms.VScrollBar, ByRef FormObj_Panel As System.Windows.Forms.Form, ByVal hDispBoxTitle_text As String, ByRef autoAddPolicy As Short, ByVal g_form As Graphics)
-        Dim hDiffToMakeLargerArea As System.Drawing.RectangleF
-        Dim bNum, ibEnd_xEU As Integer
+        Dim enclosingRectangleF As System.Drawing.RectangleF
+        Dim bNum, largeChange As Integer
 
         gNumBoxes = CShort(gNumBoxes + 1)
         ReDim Preserve gBox(gNumBoxes)
@@ -520,9 +513,9 @@ Module Display_Utilities
                 ' Values 0..30000.
                 .hPos_scrollObj.Maximum = CInt(30000 + .hPos_scrollObj.LargeChange - 1)
                 .hPos_scrollObj.SmallChange = 3000
-                ibEnd_xEU = 6000
-                .hPos_scrollObj.Maximum = CInt(.hPos_scrollObj.Maximum + ibEnd_xEU - .hPos_scrollObj.LargeChange)
-                .hPos_scrollObj.LargeChange = ibEnd_xEU
+                largeChange = 6000
+                .hPos_scrollObj.Maximum = CInt(.hPos_scrollObj.Maximum + largeChange - .hPos_scrollObj.LargeChange)
+                .hPos_scrollObj.LargeChange = largeChange
 
                 gMethod_hPos_scrollObj_Enabled = -1
             End If
@@ -532,11 +525,11 @@ Module Display_Utilities
                 .vPos_scrollObj.Minimum = 0
                 .vPos_scrollObj.Maximum = CInt(30000 + .vPos_scrollObj.LargeChange - 1)
                 .vPos_scrollObj.SmallChange = 1500    ' used for arrow buttons
-                ibEnd_xEU = 6000
+                largeChange = 6000
                 ' Same arithmetic as the horizontal bar: the reachable range is 0..30000, starting
                 ' at its middle, 15000.
-                .vPos_scrollObj.Maximum = CInt(.vPos_scrollObj.Maximum + ibEnd_xEU - .vPos_scrollObj.LargeChange)
-                .vPos_scrollObj.LargeChange = ibEnd_xEU
+                .vPos_scrollObj.Maximum = CInt(.vPos_scrollObj.Maximum + largeChange - .vPos_scrollObj.LargeChange)
+                .vPos_scrollObj.LargeChange = largeChange
                 .vPos_scrollObj.Value = 15000   ' Set value between zero and 30000.
                 gMethod_vPos_scrollObj_Enabled = -1
             End If
@@ -557,10 +550,10 @@ Module Display_Utilities
             .supportGrid_default = -1
 
             ' do this before Autoadd code so the scalings of the dispBox are reasonable
-            hDiffToMakeLargerArea = DisplayBox_Get_EnclosingRectangle(bNum, g_form)
+            enclosingRectangleF = DisplayBox_Get_EnclosingRectangle(bNum, g_form)
             ' DisplayBox_Calculate_Given_EnclosingRect measures hDispBoxTitle_text, so the title
             ' must be stored before this call.
-            Call DisplayBox_Calculate_Given_EnclosingRect(bNum, hDiffToMakeLargerArea, g_form)
+            Call DisplayBox_Calculate_Given_EnclosingRect(bNum, enclosingRectangleF, g_form)
 
             ' Displays are added after the box outline exists, so they are sized inside it.
             If Not (.autoAddPolicy = hAutoAddNone) Then Call AutoAddChannelsToThisDisplayBox(bNum, g_form)
@@ -573,12 +566,12 @@ Module Display_Utilities
     Public Sub DisplayBox_Calculate_Given_EnclosingRect(ByRef bNum As Short, ByRef enclosingRectangleF As System.Drawing.RectangleF, ByVal g_form As Graphics)
         ' Does not cast the number of displays ... Just determines the basic outer shape of the displayBox itself
         Dim ibBot_yCoord As Short
-        Dim ibHeight_scrn_xCoord, ibHeight_label_xCoord As Integer
+        Dim ibHeight_scrn_yCoord, ibHeight_label_yCoord As Integer
         With gBox(bNum)   ' make code look much easier to read
             ' The extra "A" keeps the measured height at one text line even when the title is
             ' empty.
-            ibHeight_label_xCoord = CInt(g_form.MeasureString(.hDispBoxTitle_text & "A", gEndUser_FONT).Height)
-            ibHeight_scrn_xCoord = CInt(ibHeight_label_xCoord + 2 * vSPACE_yPix(g_form))
+            ibHeight_label_yCoord = CInt(g_form.MeasureString(.hDispBoxTitle_text & "A", gEndUser_FONT).Height)
+            ibHeight_scrn_yCoord = CInt(ibHeight_label_yCoord + 2 * vSPACE_yPix(g_form))
 
             .dispBoxLeft_xCoord = CShort(enclosingRectangleF.Left)  ' left edge of thisBox in form coordinates--x axis
             .dispBoxRight_xCoord = CShort(enclosingRectangleF.Right) ' right edge of thisBox in form coordinates--x axis
@@ -586,15 +579,15 @@ Module Display_Utilities
             .dispBoxBot_yCoord = CShort(enclosingRectangleF.Bottom) ' bottom edge of thisBox in form coordinates--y axis
 
             ' get smallest dispBox size in a reasonable fashion, label on bottom, 10 pixel on top
-            ibBot_yCoord = CShort(.dispBoxTop_yCoord + (ibHeight_scrn_xCoord * 2 + CrtPix_to_GraphicsPix(10, g_form)))
+            ibBot_yCoord = CShort(.dispBoxTop_yCoord + (ibHeight_scrn_yCoord * 2 + CrtPix_to_GraphicsPix(10, g_form)))
             If .dispBoxBot_yCoord < ibBot_yCoord Then .dispBoxBot_yCoord = ibBot_yCoord
             ' make sure this thing is big enough to grab with a mouse
             If .dispBoxRight_xCoord < .dispBoxLeft_xCoord + 60 Then .dispBoxRight_xCoord = CShort(.dispBoxLeft_xCoord + 60)
             ' This is the left edge of the upper right hand small label
             .vLabelBoxLeft_xCoord = CShort(.dispBoxRight_xCoord - (g_form.MeasureString("-8.88E-88", gEndUser_FONT).Width + CrtPix_to_GraphicsPix(10, g_form)))
 
-            .hLowerLabel_Top_yCoord = CShort(.dispBoxBot_yCoord - ibHeight_scrn_xCoord)
-            .hUpperLabel_Bot_yCoord = CShort(.dispBoxTop_yCoord + ibHeight_scrn_xCoord)
+            .hLowerLabel_Top_yCoord = CShort(.dispBoxBot_yCoord - ibHeight_scrn_yCoord)
+            .hUpperLabel_Bot_yCoord = CShort(.dispBoxTop_yCoord + ibHeight_scrn_yCoord)
 
             If .hLowerLabel_Top_yCoord < .hUpperLabel_Bot_yCoord + 3 Then MsgBox("DisplayBox too small.", MsgBoxStyle.OkOnly)
 
@@ -607,7 +600,7 @@ Module Display_Utilities
     ''' </summary>
     Public Sub LastDisplay_Initialize(ByVal bNum As Short, ByVal displayType As Short, ByRef g_form As Graphics)
         ' takes the newly formed last display & adds it into the displayBox
-        Dim value_short As Short
+        Dim iMarker As Short
         Dim iDisp As Integer
 
         ' init the last display made ....
@@ -618,8 +611,8 @@ Module Display_Utilities
         With gBox(bNum).disp(iDisp)
 
             Call gBox(bNum).disp(iDisp).Initialize()
-            For value_short = 0 To 3
-                .valueAtMarker_yEU(value_short) = 0
+            For iMarker = 0 To 3
+                .valueAtMarker_yEU(iMarker) = 0
             Next
         End With
 
@@ -632,17 +625,17 @@ Module Display_Utilities
         ' This routine breaks down the dispBox into each of the displays it contains ..
         ' it is commonly called after another display is added
         Dim iDisp As Short
-        Dim dispTopBeta, ibHeight_total_xCoord As Double
-        Dim dispBotBeta As Integer
+        Dim ibHeight_disp_yCoord, ibHeight_total_yCoord As Double
+        Dim ibBot_yCoord As Integer
         Dim iTop As Integer
 
         With gBox(bNum)   ' make code look much easier to read
             ' Equal shares. E.g. 200 pixels for 3 displays puts bottoms at 67, 133 and 200 pixels
             ' below the upper label line.
-            ibHeight_total_xCoord = (.hLowerLabel_Top_yCoord - .hUpperLabel_Bot_yCoord)
+            ibHeight_total_yCoord = (.hLowerLabel_Top_yCoord - .hUpperLabel_Bot_yCoord)
 
             ' Each Display has its own upper-lower top boundaries
-            dispTopBeta = ibHeight_total_xCoord / .numDisp
+            ibHeight_disp_yCoord = ibHeight_total_yCoord / .numDisp
             iTop = .hUpperLabel_Bot_yCoord
 
             ' modify the display size so that each display is roughly the same size.
@@ -654,15 +647,15 @@ Module Display_Utilities
                     ' column.
                     If .dispRight_xCoord < .dispLeft_xCoord + 30 Then .dispRight_xCoord = CShort(.dispLeft_xCoord + 30)
 
-                    dispBotBeta = CInt((iDisp + 1) * dispTopBeta + gBox(bNum).hUpperLabel_Bot_yCoord)
-                    .dispBot_yCoord = CShort(dispBotBeta)
+                    ibBot_yCoord = CInt((iDisp + 1) * ibHeight_disp_yCoord + gBox(bNum).hUpperLabel_Bot_yCoord)
+                    .dispBot_yCoord = CShort(ibBot_yCoord)
                     ' Each top is the previous unclamped bottom, so enlarging a short display to
                     ' the 10-pixel minimum does not shift the others.
                     .dispTop_yCoord = CShort(iTop)
                     ' make sure that there is at least room for the plot.
                     If .dispBot_yCoord < .dispTop_yCoord + 10 Then .dispBot_yCoord = CShort(.dispTop_yCoord + 10)
                     ' reset for next trip through the loop
-                    iTop = dispBotBeta
+                    iTop = ibBot_yCoord
 
                     .dispHeight_yCoord = CShort(.dispBot_yCoord - .dispTop_yCoord)
                     ' Height and width must be final before the Grid_SetSpacing call, which
@@ -701,19 +694,19 @@ Module Display_Utilities
     End Sub
     Public Function DisplayBox_Get_EnclosingRectangle(ByVal bNum As Short, ByRef g_form As Graphics) As System.Drawing.RectangleF
         ' converts the dispBox into the enclosingRectangleF
-        Dim hDiffToMakeLargerArea As System.Drawing.RectangleF
+        Dim enclosingRectangleF As System.Drawing.RectangleF
 
         ' When not visible an empty rectangle is returned; the size floors in
         ' DisplayBox_Calculate_Given_EnclosingRect then give a minimal shape.
         If (DisplayBoxes_Are_Not_Visible(g_form)) Then Exit Function
 
         If (DrawingTo_PRINTER(g_form)) Then
-            hDiffToMakeLargerArea = gEndUser_GRAPHICS.VisibleClipBounds
+            enclosingRectangleF = gEndUser_GRAPHICS.VisibleClipBounds
         Else
-            hDiffToMakeLargerArea = New System.Drawing.RectangleF(CSng(gBox(bNum).BoxObj.Left), CSng(gBox(bNum).BoxObj.Top), CSng(gBox(bNum).BoxObj.Width), CSng(gBox(bNum).BoxObj.Height))
+            enclosingRectangleF = New System.Drawing.RectangleF(CSng(gBox(bNum).BoxObj.Left), CSng(gBox(bNum).BoxObj.Top), CSng(gBox(bNum).BoxObj.Width), CSng(gBox(bNum).BoxObj.Height))
         End If
 
-        DisplayBox_Get_EnclosingRectangle = hDiffToMakeLargerArea
+        DisplayBox_Get_EnclosingRectangle = enclosingRectangleF
     End Function
     ''' <summary>
     ''' Drawing needs at least one box, a graphics object, a clip at least 100 wide, and point
@@ -963,7 +956,7 @@ IsNotValid:
     ''' Keeps the middle value fixed. Factor 2 turns ±5 into ±10, so traces look half as tall.
     ''' </summary>
     Public Sub vScale_ChangeScale_OneBox(ByVal bNum As Short, ByVal scaleMult As Double, ByRef g_form As Graphics)
-        Dim ibHeight_disp_yEu, ibTopBeta, ibBotBeta As Double
+        Dim ibHeight_disp_yEu, ibTop_yEu, ibBot_yEu As Double
         Dim iDisp As Short
 
         If gBox(bNum).numDisp <= 0 Then Exit Sub
@@ -972,9 +965,9 @@ IsNotValid:
             With gBox(bNum).disp(iDisp)
                 'yEu is just the engineering unit of the data channel selected
                 ibHeight_disp_yEu = .dispHeight_yEu * scaleMult
-                ibTopBeta = .dispMid_yEu + ibHeight_disp_yEu / 2.0
-                ibBotBeta = .dispMid_yEu - ibHeight_disp_yEu / 2.0
-                Call vScale_SetWithNew_yEU_values_OneDisp(bNum, iDisp, ibTopBeta, ibBotBeta, g_form)
+                ibTop_yEu = .dispMid_yEu + ibHeight_disp_yEu / 2.0
+                ibBot_yEu = .dispMid_yEu - ibHeight_disp_yEu / 2.0
+                Call vScale_SetWithNew_yEU_values_OneDisp(bNum, iDisp, ibTop_yEu, ibBot_yEu, g_form)
 
             End With
         Next iDisp
@@ -984,8 +977,8 @@ IsNotValid:
     ''' width 10, factor 0.5 gives 0..5.
     ''' </summary>
     Public Sub hScale_StretchScale_OneBox(ByVal bNum As Short, ByVal scaleMult As Double, ByRef g_form As Graphics)
-        Dim ibMid_xEU, xEuWidth_disp_one As Double
-        Dim xEu_newStartDispOne, ibEnd_xEU As Double
+        Dim ibMid_xEU, ibWidth_xEU As Double
+        Dim ibStart_xEU, ibEnd_xEU As Double
         Dim iDisp As Short
 
         If gBox(bNum).numDisp <= 0 Then Exit Sub
@@ -994,19 +987,19 @@ IsNotValid:
             With gBox(bNum).disp(iDisp)
 
                 ' working in eu values, for x-axis
-                xEuWidth_disp_one = .dispWidth_xEU * scaleMult
+                ibWidth_xEU = .dispWidth_xEU * scaleMult
                 If (.displayType = kXYDisplay) Then
                     ' in this displayType, the center of display stays in same position as it does on screen
                     ibMid_xEU = (.dispRight_xEU - .dispLeft_xEU) / 2.0 + .dispLeft_xEU
-                    xEu_newStartDispOne = ibMid_xEU - xEuWidth_disp_one / 2
-                    ibEnd_xEU = ibMid_xEU + xEuWidth_disp_one / 2
+                    ibStart_xEU = ibMid_xEU - ibWidth_xEU / 2
+                    ibEnd_xEU = ibMid_xEU + ibWidth_xEU / 2
                 Else
                     ' in this displayType, what is put at the display's left edge remains there
-                    xEu_newStartDispOne = .dispLeft_xEU
-                    ibEnd_xEU = xEu_newStartDispOne + xEuWidth_disp_one
+                    ibStart_xEU = .dispLeft_xEU
+                    ibEnd_xEU = ibStart_xEU + ibWidth_xEU
                 End If
 
-                Call hScale_SetWithNew_xEU_values_OneDisp(bNum, iDisp, xEu_newStartDispOne, ibEnd_xEU, g_form)
+                Call hScale_SetWithNew_xEU_values_OneDisp(bNum, iDisp, ibStart_xEU, ibEnd_xEU, g_form)
             End With
 
         Next iDisp
@@ -1041,14 +1034,14 @@ IsNotValid:
     ''' replaces the value at index Int(n / 2 + 0.51); n = 5 gives 3, the middle of 0..6.
     ''' </summary>
     Public Sub vScale_DrawLabel_OneDisp(ByVal bNum As Short, ByVal dNum As Short, ByRef thisDisp As DispParm, ByRef g_form As Graphics)
-        Dim MkPlace As Short = -1
-        Dim gVertCenter As Integer
+        Dim nameLabelPending As Short = -1
+        Dim ibGrid_yCoord As Integer
         Dim LabelX, LabelY, FntHght As Integer
         Dim labelOffset As Short = CShort(CrtPix_to_GraphicsPix(4, g_form))
-        Dim gCoord As Double
-        Dim gData As Double
+        Dim grid_yCoord As Double
+        Dim grid_yEu As Double
         Dim Gridtext As String
-        Dim igNumGridLines As Integer
+        Dim iGridLine As Integer
 
         With gBox(bNum)
             If .numDisp <= 0 Then Exit Sub
@@ -1062,35 +1055,35 @@ IsNotValid:
             Call Set_gEndUser_PEN(kBlack, g_form)
 
             FntHght = CInt(gEndUser_FONT.GetHeight(g_form))
-            For igNumGridLines = 0 To (thisDisp.numGridLines_horiz_calc + 1)
-                gCoord = thisDisp.dispBot_yCoord - thisDisp.gridHeight_yCoord * igNumGridLines
-                gVertCenter = CInt(gCoord)
+            For iGridLine = 0 To (thisDisp.numGridLines_horiz_calc + 1)
+                grid_yCoord = thisDisp.dispBot_yCoord - thisDisp.gridHeight_yCoord * iGridLine
+                ibGrid_yCoord = CInt(grid_yCoord)
                 ' make sure you're showing the data coordinate values
-                gData = (gCoord + thisDisp.plotOffset_yCoord) / thisDisp.yCoord_Per_yEU
+                grid_yEu = (grid_yCoord + thisDisp.plotOffset_yCoord) / thisDisp.yCoord_Per_yEU
                 ' Over spans larger than 0.1, labels round to 3 decimals, e.g. 1.23456 becomes
                 ' 1.235.
-                If ((thisDisp.dispHeight_yEu) > 0.1) Then gData = Int(gData * 1000 + 0.5) / 1000
-                Gridtext = NumToStr(gData)
+                If ((thisDisp.dispHeight_yEu) > 0.1) Then grid_yEu = Int(grid_yEu * 1000 + 0.5) / 1000
+                Gridtext = NumToStr(grid_yEu)
 
                 ' the center grid line is labeled with the display name instead of a value.
-                ' MkPlace is set to false after the center is labeled.
-                If ((igNumGridLines = Int(.disp(dNum).numGridLines_horiz_calc / 2 + 0.51)) And MkPlace) Then
+                ' nameLabelPending is set to false after the center is labeled.
+                If ((iGridLine = Int(.disp(dNum).numGridLines_horiz_calc / 2 + 0.51)) And nameLabelPending) Then
                     Gridtext = .disp(dNum).name
-                    MkPlace = False ' IMPLIES THIS LABEL HAS BEEN PLACED ON THE SCREEN
+                    nameLabelPending = False ' IMPLIES THIS LABEL HAS BEEN PLACED ON THE SCREEN
                 End If
 
                 ' offset for Y label -- default is centered on the grid line.
-                If (igNumGridLines = 0) Then
-                    LabelY = CInt(gVertCenter - (FntHght + labelOffset / 2))
-                ElseIf (igNumGridLines = .disp(dNum).numGridLines_horiz_calc + 1) Then
-                    LabelY = CInt(gVertCenter + labelOffset / 2)
+                If (iGridLine = 0) Then
+                    LabelY = CInt(ibGrid_yCoord - (FntHght + labelOffset / 2))
+                ElseIf (iGridLine = .disp(dNum).numGridLines_horiz_calc + 1) Then
+                    LabelY = CInt(ibGrid_yCoord + labelOffset / 2)
                 Else
-                    LabelY = CInt(gVertCenter - FntHght / 2) ' by convention center just labels the text without offsets
+                    LabelY = CInt(ibGrid_yCoord - FntHght / 2) ' by convention center just labels the text without offsets
                 End If
                 LabelX = .vLabelBoxLeft_xCoord + labelOffset
                 g_form.DrawString(Gridtext, gEndUser_FONT, Brushes.Black, LabelX, LabelY)
 
-            Next igNumGridLines
+            Next iGridLine
 
             Call Set_AutoRedraw_Property(0, g_form)
         End With
@@ -1125,8 +1118,8 @@ IsNotValid:
     ''' </summary>
     Public Sub METHOD_vPos_scroll_Change(ByVal bNum As Short)
         ' This scroll takes changes in the spinner & translates to pixel changes
-        Dim ibHeight, MultRatio As Double
-        Dim ctrlIndex As Integer
+        Dim ibShift_yEu, MultRatio As Double
+        Dim iDisp As Integer
 
 
         ' Check for the number of displays. If none, then don't reset the boxes.
@@ -1144,13 +1137,13 @@ IsNotValid:
             MultRatio = MultRatio * 4  'scrolls through the display in 4 scrolls
 
             ' work on setting the offset value to puts screen in desired place for display.
-            For ctrlIndex = 0 To .numDisp - 1
-                With gBox(bNum).disp(ctrlIndex)
-                    ibHeight = .dispHeight_yEu * MultRatio
+            For iDisp = 0 To .numDisp - 1
+                With gBox(bNum).disp(iDisp)
+                    ibShift_yEu = .dispHeight_yEu * MultRatio
                     'repositions the "X" axis.
-                    Call vScale_SetWithNew_yEU_values_OneDisp(bNum, CShort(ctrlIndex), .dispTop_yEu + ibHeight, .dispBot_yEu + ibHeight, gEndUser_GRAPHICS)
+                    Call vScale_SetWithNew_yEU_values_OneDisp(bNum, CShort(iDisp), .dispTop_yEu + ibShift_yEu, .dispBot_yEu + ibShift_yEu, gEndUser_GRAPHICS)
                 End With
-            Next ctrlIndex
+            Next iDisp
             Call Redraw_OneBox(bNum, gEndUser_GRAPHICS)
         End With
     End Sub
@@ -1200,7 +1193,7 @@ IsNotValid:
     Public Sub Marker_Draw_Line_OneBox(ByVal bNum As Short, ByVal drawNewMarker As Short, ByRef thisBox As DispBoxParm, ByRef g_form As Graphics)
         Dim iDispTop_yCoord, iDispBot_yCoord, iXcoordMarker As Integer
         Dim iMarker As Short
-        Dim dOneNum As Short
+        Dim dNum As Short
 
         If thisBox.numDisp <= 0 Then Exit Sub
 
@@ -1213,15 +1206,15 @@ IsNotValid:
         If (drawNewMarker = False) Then
             Call Set_gEndUser_PEN(kWhite, g_form)
             For iMarker = 0 To thisBox.numMkrs - 1
-                dOneNum = thisBox.prevMarkerPos_dNum(iMarker)
+                dNum = thisBox.prevMarkerPos_dNum(iMarker)
                 ' Only clear marker if not at the first location.
-                If Not (dOneNum = NO_PREVIOUS_MKR) Then
-                    With thisBox.disp(dOneNum)
+                If Not (dNum = NO_PREVIOUS_MKR) Then
+                    With thisBox.disp(dNum)
                         iDispTop_yCoord = .dispTop_yCoord + 1
                         iDispBot_yCoord = .dispBot_yCoord
                     End With
                     ' where is the previous marker x-coord
-                    iXcoordMarker = Translate_xEU_to_xCoord(bNum, dOneNum, thisBox.prevMarkerPos_xEU(iMarker))
+                    iXcoordMarker = Translate_xEU_to_xCoord(bNum, dNum, thisBox.prevMarkerPos_xEU(iMarker))
                     If (iXcoordMarker >= thisBox.vLabelBoxLeft_xCoord) Then iXcoordMarker = thisBox.vLabelBoxLeft_xCoord - 1
                     g_form.DrawLine(gEndUser_PEN, iXcoordMarker, iDispTop_yCoord, iXcoordMarker, iDispBot_yCoord)
                 End If
@@ -1232,12 +1225,12 @@ IsNotValid:
         If (drawNewMarker = True) Then
             Call Set_gEndUser_PEN(kRed, g_form)
             For iMarker = 0 To thisBox.numMkrs - 1
-                dOneNum = thisBox.markerPos_dNum(iMarker)
-                With thisBox.disp(dOneNum)
+                dNum = thisBox.markerPos_dNum(iMarker)
+                With thisBox.disp(dNum)
                     iDispTop_yCoord = .dispTop_yCoord + 1
                     iDispBot_yCoord = .dispBot_yCoord
                 End With
-                iXcoordMarker = Translate_xEU_to_xCoord(bNum, dOneNum, thisBox.markerPos_xEU(iMarker))
+                iXcoordMarker = Translate_xEU_to_xCoord(bNum, dNum, thisBox.markerPos_xEU(iMarker))
                 ' Lines stop one pixel left of the label column and start below the top border of
                 ' the display.
                 If (iXcoordMarker >= thisBox.vLabelBoxLeft_xCoord) Then iXcoordMarker = thisBox.vLabelBoxLeft_xCoord - 1 ' don't let the marker get into the small label box
@@ -1256,14 +1249,9 @@ IsNotValid:
         ' Determine where to place the marker.
         Dim ibYmouse, ibXmouse As Integer
         Dim ibBoxFound, bNum, dNumNew As Short
-        Dim nameOfMouse, nameOfMouseModifiers As Short
-        Dim iDispOne, iMkr, iColor As Short
+        Dim iDisp, iMkr As Short
 
         If DisplayBoxes_Are_Not_Visible(gEndUser_GRAPHICS) Then Exit Sub
-
-        ' List some info
-        nameOfMouse = CShort(eventArgs.Button \ &H100000)
-        nameOfMouseModifiers = CShort(Control.ModifierKeys \ &H10000)
 
         ibXmouse = eventArgs.X
         ibYmouse = eventArgs.Y
@@ -1308,8 +1296,8 @@ IsNotValid:
             Call Marker_Draw_Line_OneBox(bNum, False, gBox(bNum), gEndUser_GRAPHICS)
 
             ' redraw over previous marker screen positions.
-            For iColor = 0 To gBox(bNum).numMkrs
-                dNumNew = gBox(bNum).prevMarkerPos_dNum(iColor)
+            For iMkr = 0 To gBox(bNum).numMkrs
+                dNumNew = gBox(bNum).prevMarkerPos_dNum(iMkr)
                 ' The white erase line wiped grid and trace under the old markers, so both are
                 ' redrawn for each old marker's display.
                 Call Grid_Draw_OneDisp(bNum, dNumNew, gBox(bNum), gBox(bNum).disp(dNumNew), gEndUser_GRAPHICS)
@@ -1322,9 +1310,9 @@ IsNotValid:
             Call Marker_Draw_Line_OneBox(bNum, True, gBox(bNum), gEndUser_GRAPHICS)
 
             ' plot the previous positions
-            For iDispOne = 0 To gBox(bNum).numDisp - 1
-                Call Plot_LastMarkerPos_OneDisp(bNum, iDispOne, gBox(bNum), gBox(bNum).disp(iDispOne), gEndUser_GRAPHICS)
-            Next iDispOne
+            For iDisp = 0 To gBox(bNum).numDisp - 1
+                Call Plot_LastMarkerPos_OneDisp(bNum, iDisp, gBox(bNum), gBox(bNum).disp(iDisp), gEndUser_GRAPHICS)
+            Next iDisp
             Call Marker_Draw_Text_OneBox(bNum, gBox(bNum), gEndUser_GRAPHICS)
         End With
 
@@ -1335,30 +1323,18 @@ IsNotValid:
     ''' </summary>
     Public Function Translate_xCoord_to_pointNum(ByVal bNum As Short, ByVal dNum As Short, ByVal xCoord As Short) As Integer
         ' Convert from endUser x values to endUser data values
-        Dim value_int As Integer
-
-        value_int = CInt(Int(CShort(xCoord - gBox(bNum).disp(dNum).dispLeft_xCoord) / gBox(bNum).disp(dNum).xCoord_Per_ptNum) + gBox(bNum).disp(dNum).dispLeft_ptNum)
-
-        Return value_int
+        Return CInt(Int(CShort(xCoord - gBox(bNum).disp(dNum).dispLeft_xCoord) / gBox(bNum).disp(dNum).xCoord_Per_ptNum) + gBox(bNum).disp(dNum).dispLeft_ptNum)
     End Function
     Public Function Translate_xEU_to_xCoord(ByVal bNum As Short, ByVal dNum As Short, ByVal xEU As Double) As Integer
         ' Convert from endUser x values to screen coordinates
-        Dim value_int As Integer
-
-        value_int = CInt(Int((xEU - gBox(bNum).disp(dNum).dispLeft_xEU) * gBox(bNum).disp(dNum).xCoord_Per_xEU) + gBox(bNum).disp(dNum).dispLeft_xCoord)
-
-        Return value_int
+        Return CInt(Int((xEU - gBox(bNum).disp(dNum).dispLeft_xEU) * gBox(bNum).disp(dNum).xCoord_Per_xEU) + gBox(bNum).disp(dNum).dispLeft_xCoord)
     End Function
 
     Public Function Translate_xEU_to_ptNum(ByVal bNum As Short, ByVal dNum As Short, ByVal xEU As Double) As Integer
         ' Convert from endUser x values to data point numbers
-        Dim value_int As Integer
-
         ' E.g. 0.25 units right of the left edge at 400 pixels per unit and 0.5 pixels per point
         ' gives dispLeft_ptNum + 200.
-        value_int = CInt(Int((xEU - gBox(bNum).disp(dNum).dispLeft_xEU) * gBox(bNum).disp(dNum).xCoord_Per_xEU / gBox(bNum).disp(dNum).xCoord_Per_ptNum) + gBox(bNum).disp(dNum).dispLeft_ptNum)
-
-        Return value_int
+        Return CInt(Int((xEU - gBox(bNum).disp(dNum).dispLeft_xEU) * gBox(bNum).disp(dNum).xCoord_Per_xEU / gBox(bNum).disp(dNum).xCoord_Per_ptNum) + gBox(bNum).disp(dNum).dispLeft_ptNum)
     End Function
     Public Function Translate_xCoord_to_xEU(ByVal bNum As Short, ByVal dNum As Short, ByVal xCoord As Short) As Double
         ' Convert from screen coordinates to endUser x values
@@ -1447,7 +1423,7 @@ IsNotValid:
 
         If Not ValidObject(gBox(hPos_scrollbarIndex).hPos_scrollObj) Then Exit Sub
         ' make that which can be pressed be the Zero/Center button
-        If KeyCode = 48 Then      ' zero character code
+        If KeyCode = Keys.D0 Then      ' zero character code
             gBox(hPos_scrollbarIndex).hPos_scrollObj.Value = gBox(hPos_scrollbarIndex).hPos_scrollObj.Minimum
             Call METHOD_hPos_scroll_Change(hPos_scrollbarIndex)
         End If
@@ -1458,13 +1434,13 @@ IsNotValid:
     ''' </summary>
     Public Sub METHOD_hPos_scroll_Change(ByRef Index As Short)
         ' Set up scrolling based on the horizontal scroll bar position.
-        Dim iChg, iChgDisp, iChgPerDist, oldIndexValue As Double
+        Dim scrollFraction, shift_xEU, newLeft_xEU, scrollPosFraction As Double
         Dim firstPt_Xunits_disp1 As Double
         Dim ptsPerXunit_disp1 As Double
         Dim numValidPts_disp1 As Long
         Dim hPos_scrollbarIndex As Short
-        Dim iChgAbsolute As Long
-        Dim lastValueOldAbsolute As Long
+        Dim newLeft_ptNum As Long
+        Dim oldLeft_ptNum As Long
         Dim iDisp As Short
 
         hPos_scrollbarIndex = Index
@@ -1479,43 +1455,43 @@ IsNotValid:
         If Not ValidObject(gBox(hPos_scrollbarIndex).hPos_scrollObj) Then Exit Sub
 
         With gBox(hPos_scrollbarIndex).disp(0)
-            If (.displayType = 2) Then
+            If (.displayType = kXYDisplay) Then
                 ' in the x-y plot it is the X positioning that is important
-                iChg = (gBox(hPos_scrollbarIndex).hPos_scrollObj.Value - gBox(hPos_scrollbarIndex).hPos_scroll_lastValue) / (gBox(hPos_scrollbarIndex).hPos_scrollObj.Maximum - gBox(hPos_scrollbarIndex).hPos_scrollObj.LargeChange + 1 - gBox(hPos_scrollbarIndex).hPos_scrollObj.Minimum)
-                If iChg = 0 Then Exit Sub
+                scrollFraction = (gBox(hPos_scrollbarIndex).hPos_scrollObj.Value - gBox(hPos_scrollbarIndex).hPos_scroll_lastValue) / (gBox(hPos_scrollbarIndex).hPos_scrollObj.Maximum - gBox(hPos_scrollbarIndex).hPos_scrollObj.LargeChange + 1 - gBox(hPos_scrollbarIndex).hPos_scrollObj.Minimum)
+                If scrollFraction = 0 Then Exit Sub
                 gBox(hPos_scrollbarIndex).hPos_scroll_lastValue = CShort(gBox(hPos_scrollbarIndex).hPos_scrollObj.Value)
                 ' Multiplying by 4 means one full slider sweep moves four display widths.
-                iChg = iChg * 4  ' scrolls through the display in 4 scrolls
+                scrollFraction = scrollFraction * 4  ' scrolls through the display in 4 scrolls
                 For iDisp = 0 To gBox(hPos_scrollbarIndex).numDisp - 1
                     With gBox(hPos_scrollbarIndex).disp(iDisp)
-                        iChgDisp = .dispWidth_xEU * iChg
-                        Call hScale_SetWithNew_xEU_values_OneDisp(hPos_scrollbarIndex, iDisp, .dispLeft_xEU + iChgDisp, .dispRight_xEU + iChgDisp, gEndUser_GRAPHICS)
+                        shift_xEU = .dispWidth_xEU * scrollFraction
+                        Call hScale_SetWithNew_xEU_values_OneDisp(hPos_scrollbarIndex, iDisp, .dispLeft_xEU + shift_xEU, .dispRight_xEU + shift_xEU, gEndUser_GRAPHICS)
                     End With
                 Next iDisp
                 Call Redraw_OneBox(hPos_scrollbarIndex, gEndUser_GRAPHICS)
             Else
-                lastValueOldAbsolute = .dispLeft_ptNum
-                oldIndexValue = CDbl(gBox(hPos_scrollbarIndex).hPos_scrollObj.Value - gBox(hPos_scrollbarIndex).hPos_scrollObj.Minimum) / (gBox(hPos_scrollbarIndex).hPos_scrollObj.Maximum - gBox(hPos_scrollbarIndex).hPos_scrollObj.LargeChange + 1 - gBox(hPos_scrollbarIndex).hPos_scrollObj.Minimum)
+                oldLeft_ptNum = .dispLeft_ptNum
+                scrollPosFraction = CDbl(gBox(hPos_scrollbarIndex).hPos_scrollObj.Value - gBox(hPos_scrollbarIndex).hPos_scrollObj.Minimum) / (gBox(hPos_scrollbarIndex).hPos_scrollObj.Maximum - gBox(hPos_scrollbarIndex).hPos_scrollObj.LargeChange + 1 - gBox(hPos_scrollbarIndex).hPos_scrollObj.Minimum)
                 gBox(hPos_scrollbarIndex).hPos_scroll_lastValue = CShort(gBox(hPos_scrollbarIndex).hPos_scrollObj.Value)
 
                 ' E.g. Value 15000 of 30000 reachable with 10000 points gives point 5000. At 1000
                 ' points per unit the left edge moves to 5 units, with the width unchanged.
-                iChgAbsolute = CLng(oldIndexValue * numValidPts_disp1)   ' translates a percentage to a value in points.
+                newLeft_ptNum = CLng(scrollPosFraction * numValidPts_disp1)   ' translates a percentage to a value in points.
                 ' prevent from scrolling past zero point
-                If iChgAbsolute < 0 Then
-                    iChgAbsolute = 0
+                If newLeft_ptNum < 0 Then
+                    newLeft_ptNum = 0
                 End If
 
-                If iChgAbsolute >= numValidPts_disp1 Then
-                    iChgAbsolute = numValidPts_disp1 - 1
+                If newLeft_ptNum >= numValidPts_disp1 Then
+                    newLeft_ptNum = numValidPts_disp1 - 1
                 End If
 
                 ' avoid any roundoff by not reseting the display unless the position has changed
-                If Not (lastValueOldAbsolute = iChgAbsolute) Then
-                    iChgPerDist = iChgAbsolute / ptsPerXunit_disp1
+                If Not (oldLeft_ptNum = newLeft_ptNum) Then
+                    newLeft_xEU = newLeft_ptNum / ptsPerXunit_disp1
                     For iDisp = 0 To gBox(hPos_scrollbarIndex).numDisp - 1
                         ' Every display gets display 0's current width.
-                        Call hScale_SetWithNew_xEU_values_OneDisp(hPos_scrollbarIndex, iDisp, iChgPerDist, iChgPerDist + (.dispRight_xEU - .dispLeft_xEU), gEndUser_GRAPHICS)
+                        Call hScale_SetWithNew_xEU_values_OneDisp(hPos_scrollbarIndex, iDisp, newLeft_xEU, newLeft_xEU + (.dispRight_xEU - .dispLeft_xEU), gEndUser_GRAPHICS)
                     Next iDisp
                     Call Redraw_OneBox(hPos_scrollbarIndex, gEndUser_GRAPHICS)
                 End If
@@ -1560,14 +1536,13 @@ IsNotValid:
 
     End Sub
     Public Sub hScale_SetWithNew_xEU_values_OneDisp(ByVal bNum As Short, ByVal dNum As Short, ByVal dispLeft_xEU As Double, ByVal dispRight_xEU As Double, ByRef g_form As Graphics)
-        Dim width_Num, width_Eu As Double
+        Dim firstPt_Xunits_thisDisp, ptsPerXunit_thisDisp As Double
         Dim numValidPts As Long
 
         If gBox(bNum).numDisp <= dNum Then Exit Sub
 
-        ' width_Eu receives this display's points per x unit and width_Num its first point's x
-        ' position. Only the rate is used below.
-        Call GetDataParams(bNum, dNum, width_Eu, numValidPts, width_Num)
+        ' Of this display's data parameters only the rate is used below.
+        Call GetDataParams(bNum, dNum, ptsPerXunit_thisDisp, numValidPts, firstPt_Xunits_thisDisp)
 
         ' The early exit below compares against the stored range. Callers that must recompute with
         ' an unchanged range first alter dispLeft_xEU.
@@ -1586,11 +1561,11 @@ IsNotValid:
 
             ' if this .xCoord_Per_xEU = 0 -- you have a serious zero width problem somewhere else
             If (.xCoord_Per_xEU = 0) Then .xCoord_Per_xEU = 1
-            If (width_Eu = 0) Then
+            If (ptsPerXunit_thisDisp = 0) Then
                 Call EndProgram_solriVik("why sRate 0?")
             End If
 
-            Call hScale_SetPtsPerHscale_OneDisp(bNum, dNum, width_Eu)
+            Call hScale_SetPtsPerHscale_OneDisp(bNum, dNum, ptsPerXunit_thisDisp)
 
             ' Only display 0 redraws the x labels, since hScale_DrawLowerLabel_OneBox reads every
             ' label value from disp(0).
@@ -1636,7 +1611,7 @@ IsNotValid:
         Dim markerNumPts As Long
         Dim markerNumDisp As Short
         Dim dispLeftX, dispTopY As Integer
-        Dim markerPtNum_minus1 As Long
+        Dim lastPtNum As Long
         Dim ptsPerXunit_thisDisp, firstPt_Xunits_thisDisp As Double
         Dim iMarker As Short
 
@@ -1654,13 +1629,13 @@ IsNotValid:
                 markerPtNum = Translate_xEU_to_ptNum(bNum, markerNumDisp, thisBox.markerPos_xEU(iMarker))
 
                 Call GetDataParams(bNum, markerNumDisp, ptsPerXunit_thisDisp, markerNumPts, firstPt_Xunits_thisDisp)
-                markerPtNum_minus1 = markerNumPts - 1
+                lastPtNum = markerNumPts - 1
 
                 ' keep value in range as available data values
                 If markerPtNum < 0 Then markerPtNum = 0
-                If markerPtNum > markerPtNum_minus1 Then markerPtNum = markerPtNum_minus1
+                If markerPtNum > lastPtNum Then markerPtNum = lastPtNum
 
-                If (markerPtNum <= markerPtNum_minus1 And markerPtNum >= 0) Then
+                If (markerPtNum <= lastPtNum And markerPtNum >= 0) Then
 
                     ' check to see if the display is a digitized channel and reacts accordingly.
                     If (.cNum = NO_DIGI_CHAN) Then
@@ -1750,10 +1725,10 @@ IsNotValid:
     Public Sub vScale_DrawLabel_OneBox(ByVal bNum As Short, ByRef g_form As Graphics)
         ' Draw the scale labels for the y-axis.
 
-        Dim dTemp As Short
+        Dim dNum As Short
 
-        For dTemp = 0 To (gBox(bNum).numDisp - 1)
-            Call vScale_DrawLabel_OneDisp(bNum, dTemp, gBox(bNum).disp(dTemp), g_form)
+        For dNum = 0 To (gBox(bNum).numDisp - 1)
+            Call vScale_DrawLabel_OneDisp(bNum, dNum, gBox(bNum).disp(dNum), g_form)
         Next
     End Sub
     Public Sub Borders_Draw_AllBoxes(ByRef g_form As Graphics)
@@ -1812,15 +1787,15 @@ IsNotValid:
         End If
     End Sub
     Public Sub Marker_Draw_Line_AllBoxes(ByRef g_form As Graphics)
-        Dim iMarker As Short
-        For iMarker = 0 To gNumBoxes - 1
-            Call Marker_Draw_Line_OneBox(iMarker, -1, gBox(iMarker), g_form)
+        Dim box_index As Short
+        For box_index = 0 To gNumBoxes - 1
+            Call Marker_Draw_Line_OneBox(box_index, -1, gBox(box_index), g_form)
         Next
     End Sub
     Public Sub Marker_Draw_Text_AllBoxes(ByRef g_form As Graphics)
-        Dim iMarker As Short
-        For iMarker = 0 To gNumBoxes - 1
-            Call Marker_Draw_Text_OneBox(iMarker, gBox(iMarker), g_form)
+        Dim box_index As Short
+        For box_index = 0 To gNumBoxes - 1
+            Call Marker_Draw_Text_OneBox(box_index, gBox(box_index), g_form)
         Next
     End Sub
     Public Sub METHOD_Print_Screen_Button()
@@ -1851,13 +1826,13 @@ IsNotValid:
             ' Create printerSettings
             pDoc.PrinterSettings = New System.Drawing.Printing.PrinterSettings
             ' Create the Printer Dialog Box
-            Dim printDerk As New PrintDialog
-            printDerk.Document = pDoc
-            printDerk.UseEXDialog = True
+            Dim printDialogBox As New PrintDialog
+            printDialogBox.Document = pDoc
+            printDialogBox.UseEXDialog = True
             ' Show the Printer Dialog Box -- allows users to set printer defaults, etc
             Dim result As DialogResult = DialogResult.Cancel
             Try
-                result = printDerk.ShowDialog()
+                result = printDialogBox.ShowDialog()
             Catch e As Exception
                 MessageBox.Show("We tried to show printer dialog and hit an error. ", e.ToString())
             End Try
@@ -1865,7 +1840,7 @@ IsNotValid:
                 ' Print each page
                 pDoc.Print()
             End If
-            printDerk.Dispose()
+            printDialogBox.Dispose()
             pDoc.Dispose()
 
         Catch e As Exception
@@ -1878,41 +1853,41 @@ IsNotValid:
     ''' </summary>
     Public Sub Draw_OneDisplayBox_To_PRINTER(ByVal sender As Object, ByVal ev As System.Drawing.Printing.PrintPageEventArgs)
         Dim ibHeader As Integer
-        Dim netPrintGraphics As Graphics
+        Dim printGraphics As Graphics
         Dim headerText As String
-        Dim bNumOne As Short
+        Dim bNum As Short
         Dim printEnclosingRectangleF As System.Drawing.RectangleF
         Dim pageMarginAreaToPrintRectangleF As System.Drawing.RectangleF
 
         If gNextDisplayBoxToPrint_bNum < gNumBoxes Then
 
-            bNumOne = gNextDisplayBoxToPrint_bNum
+            bNum = gNextDisplayBoxToPrint_bNum
 
-            netPrintGraphics = ev.Graphics
+            printGraphics = ev.Graphics
 
-            ' relevant to 1/100 inch Page Margin option -- multiply by 100/netPrintGraphics.DpiX
-            netPrintGraphics.PageUnit = GraphicsUnit.Pixel
+            ' relevant to 1/100 inch Page Margin option -- multiply by 100/printGraphics.DpiX
+            printGraphics.PageUnit = GraphicsUnit.Pixel
 
             'Print the header
-            headerText = Format(Today, "Long Date") & ", " & Format(TimeOfDay, "hh:mm:ss AMPM") & ", Page #" & Str(bNumOne + 1)  ' first time through it prints page #1
+            headerText = Format(Today, "Long Date") & ", " & Format(TimeOfDay, "hh:mm:ss AMPM") & ", Page #" & Str(bNum + 1)  ' first time through it prints page #1
             ' the following rectangle is 1/100 inch within the original margin
-            pageMarginAreaToPrintRectangleF = New Drawing.RectangleF(CSng((ev.MarginBounds.Left + 2) * 0.01 * netPrintGraphics.DpiX), CSng((ev.MarginBounds.Top + 2) * 0.01 * netPrintGraphics.DpiY), CSng((ev.MarginBounds.Width - 4) * 0.01 * netPrintGraphics.DpiX), CSng((ev.MarginBounds.Height - 4) * 0.01 * netPrintGraphics.DpiY))
+            pageMarginAreaToPrintRectangleF = New Drawing.RectangleF(CSng((ev.MarginBounds.Left + 2) * 0.01 * printGraphics.DpiX), CSng((ev.MarginBounds.Top + 2) * 0.01 * printGraphics.DpiY), CSng((ev.MarginBounds.Width - 4) * 0.01 * printGraphics.DpiX), CSng((ev.MarginBounds.Height - 4) * 0.01 * printGraphics.DpiY))
             ' The header band is 1.5 text lines high and is taken off the bottom of the box area.
-            ibHeader = CInt(1.5 * netPrintGraphics.MeasureString(headerText, gEndUser_FONT).Height)
+            ibHeader = CInt(1.5 * printGraphics.MeasureString(headerText, gEndUser_FONT).Height)
             printEnclosingRectangleF = New Drawing.RectangleF(pageMarginAreaToPrintRectangleF.Left, pageMarginAreaToPrintRectangleF.Top, pageMarginAreaToPrintRectangleF.Width, pageMarginAreaToPrintRectangleF.Height - ibHeader)
 
             ' Change box parameters to the page
-            Call DisplayBox_Calculate_Given_EnclosingRect(bNumOne, printEnclosingRectangleF, netPrintGraphics)
+            Call DisplayBox_Calculate_Given_EnclosingRect(bNum, printEnclosingRectangleF, printGraphics)
             ' Calculate the enclosed displays (within the box)
-            Call DisplayBox_Calculate_Enclosed_Displays(bNumOne, netPrintGraphics)
+            Call DisplayBox_Calculate_Enclosed_Displays(bNum, printGraphics)
             ' draws the display box and enclosed displays on the page
-            Call Redraw_OneBox(bNumOne, netPrintGraphics)
+            Call Redraw_OneBox(bNum, printGraphics)
 
             'DrawHeader
-            netPrintGraphics.DrawString(headerText, gEndUser_FONT, Brushes.Black, pageMarginAreaToPrintRectangleF.Left + CrtPix_to_GraphicsPix(2, netPrintGraphics), CSng(pageMarginAreaToPrintRectangleF.Bottom - ibHeader * 0.1))
+            printGraphics.DrawString(headerText, gEndUser_FONT, Brushes.Black, pageMarginAreaToPrintRectangleF.Left + CrtPix_to_GraphicsPix(2, printGraphics), CSng(pageMarginAreaToPrintRectangleF.Bottom - ibHeader * 0.1))
 
             ' restore the scaling factors for the screen
-            Call DisplayBox_Calculate_DisplayBox_And_All_Displays(bNumOne, gEndUser_GRAPHICS)
+            Call DisplayBox_Calculate_DisplayBox_And_All_Displays(bNum, gEndUser_GRAPHICS)
         End If
 
         ' The counter steps even when no box was printed. E.g. with 3 boxes, pages 1 and 2 report
@@ -1934,15 +1909,15 @@ IsNotValid:
         Dim numPts_thisDisp As Long
         Dim ptsPerXunit_thisDisp As Double
         Dim numPts_thisDispMinus1 As Long
-        Dim drawPointOnly_toggle As Integer
-        Dim dotSizeErrMarginPix As Integer
+        Dim ptStep As Integer
+        Dim dotRadiusPix As Integer
         Dim data_sngYeu, data_sngXeu As Single
         Dim plot_yCoord As Integer
         Dim plot_xCoord As Integer
         Dim plot_xCoord_old_value As Integer
         Dim plot_yCoord_old_value As Integer
         Dim ptIndex As Long
-        Dim drawPoints_or_lines As Short
+        Dim havePreviousPt As Short
         Dim plot_markersOnly As Short
 
         ' if you choose to do XY display then the X values come from the X data
@@ -1961,7 +1936,7 @@ IsNotValid:
         If (first_ptNum > last_ptNum) Then Exit Sub
 
         ' dot size used when there are few points on the display
-        dotSizeErrMarginPix = CrtPix_to_GraphicsPix(2, g_form)
+        dotRadiusPix = CrtPix_to_GraphicsPix(2, g_form)
 
         Call Set_AutoRedraw_Property(-1, g_form)
         Call Set_gEndUser_PEN(kBlue, g_form)
@@ -1982,10 +1957,10 @@ IsNotValid:
             ' go back to include the extra segment part if you are not at point zero already
             If (first_ptNum > 0) Then first_ptNum = first_ptNum - 1
 
-            drawPoints_or_lines = 0
+            havePreviousPt = 0
 
             ' on the xy plot see every point; otherwise skip points that fall on the same pixel
-            drawPointOnly_toggle = CInt(IIf(plot_markersOnly <> 0, 1, Int(thisDisp.dispWidth_numPts / 2048) + 1))
+            ptStep = CInt(IIf(plot_markersOnly <> 0, 1, Int(thisDisp.dispWidth_numPts / 2048) + 1))
 
             ' Printer lines are 0.5 device dots wide, finer than the 1-pixel screen lines.
             If DrawingTo_PRINTER(g_form) Then
@@ -1994,7 +1969,7 @@ IsNotValid:
                 gEndUser_PEN.Width = 1
             End If
 
-            For ptIndex = first_ptNum To last_ptNum Step drawPointOnly_toggle
+            For ptIndex = first_ptNum To last_ptNum Step ptStep
 
                 ' acquire current point
                 If (thisDisp.cNum = NO_DIGI_CHAN) Then
@@ -2029,15 +2004,15 @@ IsNotValid:
                     plot_xCoord = CInt((ptIndex - thisDisp.dispLeft_ptNum) * thisDisp.xCoord_Per_ptNum + thisDisp.dispLeft_xCoord)
                 End If
 
-                If drawPoints_or_lines Then
+                If havePreviousPt Then
                     g_form.DrawLine(gEndUser_PEN, plot_xCoord_old_value, plot_yCoord_old_value, plot_xCoord, plot_yCoord)
                     ' put a dot on the line when there are few points on the display
                     If (thisDisp.dispWidth_numPts <= 64) And Not plot_markersOnly Then
-                        g_form.DrawEllipse(gEndUser_PEN, plot_xCoord - dotSizeErrMarginPix, plot_yCoord - dotSizeErrMarginPix, dotSizeErrMarginPix * 2, dotSizeErrMarginPix * 2)
+                        g_form.DrawEllipse(gEndUser_PEN, plot_xCoord - dotRadiusPix, plot_yCoord - dotRadiusPix, dotRadiusPix * 2, dotRadiusPix * 2)
                     End If
                 Else
                     ' don't draw the first time that pts are calculated
-                    drawPoints_or_lines = True
+                    havePreviousPt = True
                 End If
                 ' reset the values for the next line segment
                 plot_xCoord_old_value = plot_xCoord
@@ -2060,20 +2035,20 @@ IsNotValid:
     Public Sub Plot_LastMarkerPos_OneDisp(ByVal bNum As Short, ByVal dNum As Short, ByRef thisBox As DispBoxParm, ByRef thisDisp As DispParm, ByRef g_form As Graphics)
         ' Re-draws the data near the previous marker positions in this display.
         ' Used when marker position or channel is changed.
-        Const endAreCoveredAlready As Long = 3
-        Dim iZ As Short
-        Dim iMarker As Long
+        Const ptsEachSide As Long = 3
+        Dim iMarker As Short
+        Dim marker_ptNum As Long
 
         If (thisBox.numDisp <= 0) Then Exit Sub
 
         ' loop on the markers in the box
-        For iZ = 0 To thisBox.numMkrs
+        For iMarker = 0 To thisBox.numMkrs
 
             ' Reading old values of the markers not the current values of the markers
-            If thisBox.prevMarkerPos_dNum(iZ) = dNum Then
-                iMarker = Translate_xEU_to_ptNum(bNum, dNum, thisBox.prevMarkerPos_xEU(iZ))
+            If thisBox.prevMarkerPos_dNum(iMarker) = dNum Then
+                marker_ptNum = Translate_xEU_to_ptNum(bNum, dNum, thisBox.prevMarkerPos_xEU(iMarker))
                 ' go over the old data with good data.
-                Call Plot_Segment_OneDisp(bNum, dNum, thisBox, thisDisp, iMarker - endAreCoveredAlready, iMarker + endAreCoveredAlready, g_form)
+                Call Plot_Segment_OneDisp(bNum, dNum, thisBox, thisDisp, marker_ptNum - ptsEachSide, marker_ptNum + ptsEachSide, g_form)
             End If
         Next
     End Sub
@@ -2122,7 +2097,7 @@ IsNotValid:
     ''' </summary>
     Public Sub Grid_Draw_OneDisp(ByVal bNum As Short, ByVal dNum As Short, ByRef thisBox As DispBoxParm, ByRef thisDisp As DispParm, ByRef g_form As Graphics)
         ' Draw the Grid on the display.
-        Dim i, j, ibHighlightHalfWidth_yCoord, ibXcoordGrid, ibYcoordGrid As Integer
+        Dim i, j, ibTickHalfLength, ibXcoordGrid, ibYcoordGrid As Integer
         Dim ibNumGridTicks_x, ibNumGridTicks_y As Integer
 
         If (thisBox.numDisp <= 0) Then Exit Sub
@@ -2146,12 +2121,12 @@ IsNotValid:
                 ' E.g. 5 vertical lines and 3 ticks per grid give 6 * 4 = 24 intervals, so 23
                 ' ticks along the center horizontal line.
                 ibNumGridTicks_y = (thisDisp.numGridLines_vert_calc + 1) * (thisDisp.ticksPerGrid_horiz_calc + 1)
-                ibHighlightHalfWidth_yCoord = CrtPix_to_GraphicsPix(2, g_form)
+                ibTickHalfLength = CrtPix_to_GraphicsPix(2, g_form)
                 For j = 1 To (ibNumGridTicks_y - 1)
                     ibXcoordGrid = CInt((thisDisp.dispRight_xCoord - thisDisp.dispLeft_xCoord) / ibNumGridTicks_y * j + thisDisp.dispLeft_xCoord)
                     ' Ticks reach 2 pixels above the line and 4 below; the vertical-line ticks
                     ' reach 2 left and 4 right.
-                    g_form.DrawLine(gEndUser_PEN, ibXcoordGrid, ibYcoordGrid - ibHighlightHalfWidth_yCoord, ibXcoordGrid, ibYcoordGrid + ibHighlightHalfWidth_yCoord + CrtPix_to_GraphicsPix(2, g_form))
+                    g_form.DrawLine(gEndUser_PEN, ibXcoordGrid, ibYcoordGrid - ibTickHalfLength, ibXcoordGrid, ibYcoordGrid + ibTickHalfLength + CrtPix_to_GraphicsPix(2, g_form))
                 Next j
             End If
 
@@ -2166,10 +2141,10 @@ IsNotValid:
 
             If (i = Int(thisDisp.numGridLines_vert_calc / 2) + 1) Then
                 ibNumGridTicks_x = (thisDisp.numGridLines_horiz_calc + 1) * (thisDisp.ticksPerGrid_vert_calc + 1)
-                ibHighlightHalfWidth_yCoord = CrtPix_to_GraphicsPix(2, g_form)
+                ibTickHalfLength = CrtPix_to_GraphicsPix(2, g_form)
                 For j = 1 To ibNumGridTicks_x - 1
                     ibYcoordGrid = CInt(((thisDisp.dispBot_yCoord - thisDisp.dispTop_yCoord) / ibNumGridTicks_x) * j + thisDisp.dispTop_yCoord)
-                    g_form.DrawLine(gEndUser_PEN, ibXcoordGrid - ibHighlightHalfWidth_yCoord, ibYcoordGrid, ibXcoordGrid + ibHighlightHalfWidth_yCoord + CrtPix_to_GraphicsPix(2, g_form), ibYcoordGrid)
+                    g_form.DrawLine(gEndUser_PEN, ibXcoordGrid - ibTickHalfLength, ibYcoordGrid, ibXcoordGrid + ibTickHalfLength + CrtPix_to_GraphicsPix(2, g_form), ibYcoordGrid)
                 Next j
             End If
 
@@ -2183,13 +2158,13 @@ IsNotValid:
     End Sub
     Public Sub hScale_DrawLowerLabel_OneBox(ByVal bNum As Short, ByRef thisBox As DispBoxParm, ByRef g_form As Graphics)
         ' BOX LABELLING of the x-axis -- bottom of the box region
-        Dim vSpacing As Short = CShort(CrtPix_to_GraphicsPix(4, g_form))
-        Dim ibLabelVert, ibLabelHorz, ibFntLen, ibLabelY As Integer
-        Dim gEndCoord As Integer
-        Dim worksForX As Double
+        Dim labelSpacing As Short = CShort(CrtPix_to_GraphicsPix(4, g_form))
+        Dim ibLabelLeft_xCoord, ibGrid_xCoord, ibFntLen, ibLabelY As Integer
+        Dim ibLastLabelRight_xCoord As Integer
+        Dim grid_xCoord As Double
         Dim HGridLabelValue As Double
         Dim HGridLabelString As String
-        Dim igNumHorizGridLines As Integer
+        Dim iGridLine As Integer
         Dim strSizeF As System.Drawing.SizeF
 
         If (thisBox.numDisp <= 0) Then Exit Sub
@@ -2199,18 +2174,18 @@ IsNotValid:
         Clear_Rectangle(thisBox.dispBoxLeft_xCoord + 1, thisBox.dispBoxBot_yCoord - 1, thisBox.dispBoxRight_xCoord - 1, thisBox.hLowerLabel_Top_yCoord + 1, g_form)
 
         ' right end of the last label drawn
-        gEndCoord = 0 - vSpacing * 2 + thisBox.dispBoxLeft_xCoord
+        ibLastLabelRight_xCoord = 0 - labelSpacing * 2 + thisBox.dispBoxLeft_xCoord
 
         Call Set_gEndUser_PEN(kBlack, g_form)
 
         ' mark off the numbers on the X-axis
-        For igNumHorizGridLines = 0 To (thisBox.disp(0).numGridLines_vert_calc + 1)
+        For iGridLine = 0 To (thisBox.disp(0).numGridLines_vert_calc + 1)
 
-            worksForX = thisBox.disp(0).gridWidth_xCoord * igNumHorizGridLines + thisBox.dispBoxLeft_xCoord
-            ibLabelHorz = CInt(worksForX)
+            grid_xCoord = thisBox.disp(0).gridWidth_xCoord * iGridLine + thisBox.dispBoxLeft_xCoord
+            ibGrid_xCoord = CInt(grid_xCoord)
 
             With thisBox.disp(0) ' hscale labels are taken from thisBox.disp(0) values
-                HGridLabelValue = (worksForX - .dispLeft_xCoord) / .xCoord_Per_xEU + .dispLeft_xEU
+                HGridLabelValue = (grid_xCoord - .dispLeft_xCoord) / .xCoord_Per_xEU + .dispLeft_xEU
                 If .dispWidth_xEU > 0.1 Then HGridLabelValue = Int(HGridLabelValue * 1000 + 0.5) / 1000
                 ' convert to final value
                 HGridLabelString = NumToStr(HGridLabelValue)
@@ -2220,22 +2195,22 @@ IsNotValid:
             ibFntLen = CInt(strSizeF.Width)
 
             ' Left justify the first label; center all others
-            If igNumHorizGridLines = 0 Then
-                ibLabelVert = ibLabelHorz + vSpacing
+            If iGridLine = 0 Then
+                ibLabelLeft_xCoord = ibGrid_xCoord + labelSpacing
             Else
-                ibLabelVert = CInt(ibLabelHorz - ibFntLen / 2)
+                ibLabelLeft_xCoord = CInt(ibGrid_xCoord - ibFntLen / 2)
             End If
 
             ' don't draw the label on top of the last one
-            If ibLabelVert < gEndCoord + vSpacing * 3 Then ibLabelVert = gEndCoord + vSpacing * 3
+            If ibLabelLeft_xCoord < ibLastLabelRight_xCoord + labelSpacing * 3 Then ibLabelLeft_xCoord = ibLastLabelRight_xCoord + labelSpacing * 3
 
             ' if there is not enough room then skip this label
-            If Not (ibLabelVert > ibLabelHorz + vSpacing + 1) Then
+            If Not (ibLabelLeft_xCoord > ibGrid_xCoord + labelSpacing + 1) Then
                 ibLabelY = thisBox.hLowerLabel_Top_yCoord + vSPACE_yPix(g_form)
-                gEndCoord = ibLabelVert + ibFntLen
-                g_form.DrawString(HGridLabelString, gEndUser_FONT, Brushes.Black, ibLabelVert, ibLabelY)
+                ibLastLabelRight_xCoord = ibLabelLeft_xCoord + ibFntLen
+                g_form.DrawString(HGridLabelString, gEndUser_FONT, Brushes.Black, ibLabelLeft_xCoord, ibLabelY)
             End If
-        Next igNumHorizGridLines
+        Next iGridLine
 
         Call Set_AutoRedraw_Property(0, g_form)
 
@@ -2261,7 +2236,7 @@ IsNotValid:
     ''' </summary>
     Public Sub Borders_Draw_OneBox(ByVal bNum As Short, ByRef g_form As Graphics)
         ' Draws the box borders using the current box characteristics.
-        Dim tempShort As Short
+        Dim iDisp As Short
         Dim rect As System.Drawing.Rectangle
 
         Call Set_gEndUser_PEN(kBlack, g_form)
@@ -2278,11 +2253,11 @@ IsNotValid:
             Else
                 gEndUser_PEN.Width = 2
             End If
-            For tempShort = 0 To .numDisp - 2
+            For iDisp = 0 To .numDisp - 2
                 ' "-2" because you do not want a line at the very bottom of the display region.
-                g_form.DrawLine(gEndUser_PEN, CInt(.disp(tempShort).dispLeft_xCoord), CInt(.disp(tempShort).dispBot_yCoord), CInt(.dispBoxRight_xCoord), CInt(.disp(tempShort).dispBot_yCoord))
+                g_form.DrawLine(gEndUser_PEN, CInt(.disp(iDisp).dispLeft_xCoord), CInt(.disp(iDisp).dispBot_yCoord), CInt(.dispBoxRight_xCoord), CInt(.disp(iDisp).dispBot_yCoord))
 
-            Next tempShort
+            Next iDisp
             gEndUser_PEN.Width = 2
 
             rect = New Rectangle(.dispBoxLeft_xCoord, .dispBoxTop_yCoord, .dispBoxRight_xCoord - .dispBoxLeft_xCoord, .dispBoxBot_yCoord - .dispBoxTop_yCoord)

@@ -938,7 +938,7 @@ OUT_Get_iWp_LicenseState_Safe:
                     ' program ends.
                     If (dispNum >= gBox(boxNum).numDisp) Then
                         tempDispNum = dispNum
-                        Call Add_DigitizeChannels_To_OneBox(boxNum, CType(tempDispNum, Short), CType(tempDispNum, Short), 1, g_form)
+                        Call Add_DigitizeChannels_To_OneBox(boxNum, CType(tempDispNum, Short), CType(tempDispNum, Short), kYindexDisplay, g_form)
                         If dispNum >= gBox(boxNum).numDisp Then
                             Call EndProgram_solriVik("AddDisp Err")
                         End If
