@@ -115,20 +115,20 @@ Public gMAX_NUM_DIGI_CH_IN_SYSTEM_solriVik32dll As Integer
 'The REAL values of the buffer limits above are what is stored in the registry when solriVik32.dll first loads.
 
 '   CanLoadMore
-'    逻辑指示器 - 真表示数据数组已分配，但尚未完全加载。
-'        FALSE表示数组尚未分配或数组中的数据与器件同步。
-'        调用capture_NativeBuf_ptr函数然后指定此属性将填充数组并使其与器件保持同步。
-'        这对于大多数实时应用程序非常有用，但如果您想避免更新每个循环的数据集，也可以保持关闭
+'    Logical indicator - TRUE means the data array is allocated but not yet fully loaded.
+'        FALSE means the array is not yet allocated or the data in the array is in sync with the device.
+'        Calling capture_NativeBuf_ptr and then setting this property fills the array and keeps it in sync with the device.
+'        This is very useful for most real-time applications, but it can also be left off if you want to avoid updating the data set on every loop
 
-'   数组是否已分配
-'    与CanLoadMore相关。
-'    这个 I NetLogical对象表示数据数组当前是否已分配。
-'    如果不是，它将在capture_NativeBuf_ptr处。
-'    这意味着第一次循环将花费比平常时间长得多。
-'    对于其他循环，数组中已经有数据来计算平均值和振幅，那么为什么要费心更新它呢？
-'    尽管如此，循环到循环同步是通过allocated与NOT(CanLoadMore)相同的。
-'    如果这些值不同步，那么数据可能不再正确。
-'  将值传递给NativeBufPtr(fieldNum_Channel_dataArrayX，值)。
+'   Allocated
+'    Related to CanLoadMore.
+'    This I NetLogical object tells whether the data array is currently allocated.
+'    If not, it will be at capture_NativeBuf_ptr.
+'    This means the first loop takes much longer than usual.
+'    On the other loops the array already holds data to compute averages and amplitudes, so why bother updating it?
+'    Even so, loop-to-loop sync means Allocated is the same as NOT(CanLoadMore).
+'    If these values are out of sync, the data may no longer be correct.
+'  Pass the value to NativeBufPtr(fieldNum_Channel_dataArrayX, value).
 
 'CanLoadMore  Allocated  Meaning
 '--------------------------------------------------------
@@ -139,11 +139,11 @@ Public gMAX_NUM_DIGI_CH_IN_SYSTEM_solriVik32dll As Integer
 
 
 '    dataBufFull
-'    Size_t值。
-'    如果CanLoadMore为FALSE，则读取此值的结果。
-'    如果CanLoadMore为TRUE，则最小化此Value的值。
-'    将值传递给NativeBufPtr(fieldNum_Channel_dataArrayX，值)。
-'    请注意，如果您不想加载整个数组，则可以将较低的值传递给NativeBufPtr。
+'    A Size_t value.
+'    If CanLoadMore is FALSE, reading this gives the result.
+'    If CanLoadMore is TRUE, this Value is minimized.
+'    Pass the value to NativeBufPtr(fieldNum_Channel_dataArrayX, value).
+'    Note that if you do not want to load the whole array, you can pass a lower value to NativeBufPtr.
 
 
 '*******************Now the definition of the LargeDataArray structure******************
