@@ -864,7 +864,7 @@ Module Display_Utilities
                     .dataArrayX.arrayIsPinned = False
                     ReDim .dataArrayX.data(0)
                     ' set the title used for labeling
-                    Call solriVik_VB_GetFieldcStr(gDigiChan(cNum), -6, 3, .name)
+                    Call solriVik_VB_GetFieldcStr(gDigiChan(cNum), sgt_General, fldNum_General_userName, .name)
                     ' and set the pointer back to the gBox structs.
                     gDigiChan(dNum).bNum = bNum
                     gDigiChan(dNum).dNum = dNum
@@ -1411,7 +1411,7 @@ IsNotValid:
 
     Public Sub METHOD_ChanOpt_Button_Click()
         ' Opens the channel options window.
-        Call Open_elvoBex_Window_VB(2)
+        Call Open_elvoBex_Window_VB(solriVikCM_OpenWindow_Network)
     End Sub
     Public Sub METHOD_hPos_scroll_KeyDown(ByRef Index As Short, ByRef KeyCode As Short, ByRef Shift As Short)
 

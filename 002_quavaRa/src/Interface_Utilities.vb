@@ -270,8 +270,8 @@ Module Interface_Utilities
         ' own.
         cString_ArrayDataAddrHandle.Free()      'Dispose of our pinning.
 
-        ' Any intention other than intention_setValue is treated as a read, so VB_string is overwritten with what
-        ' the driver left in the buffer.
+        ' Any intention other than intention_setValue is treated as a read, so VB_string is
+        ' overwritten with what the driver left in the buffer.
         If intention <> intention_setValue Then Copy_cStr_TO_VbStr(cString, VB_string)
     End Function
 
